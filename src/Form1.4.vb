@@ -109,7 +109,7 @@ Partial Friend Class Form1
                     Cmd2.CommentCommand.Comment = "**"
                     Cmd2.SetMasterArm()
                     Cmd2.ReDraw()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Next
 
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
@@ -119,7 +119,7 @@ Partial Friend Class Form1
                 Cmd2.CommentCommand.Comment = "** LASER PARTPROGRAM CREATED BY TACTILE >>> LASER (CMS) CONVERTER,  V." & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
                 Cmd2.SetMasterArm()
                 Cmd2.ReDraw()
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
                 Cmd2 = PCDPP2.Commands.LastCommand
@@ -127,7 +127,7 @@ Partial Friend Class Form1
                 Cmd2.CommentCommand.Comment = "** Conversion mode type = " & GlobalConversionType
                 Cmd2.SetMasterArm()
                 Cmd2.ReDraw()
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 ' Any conversion type other than 1 or 2 gets no mode-specific notes.
                 If GlobalConversionType = 1 Then
@@ -144,7 +144,7 @@ Partial Friend Class Form1
                     Cmd2.CommentCommand.Comment = "**"
                     Cmd2.SetMasterArm()
                     Cmd2.ReDraw()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Next
 
                 ' Portable conversions skip the acceleration, scan speed and fly-mode commands.
@@ -169,7 +169,7 @@ Partial Friend Class Form1
                     Cmd2.CommentCommand.Comment = "**"
                     Cmd2.SetMasterArm()
                     Cmd2.ReDraw()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Next
 
                 If Not PortableConversion Then
@@ -206,7 +206,7 @@ Partial Friend Class Form1
                     Cmd2.CommentCommand.Comment = "**"
                     Cmd2.SetMasterArm()
                     Cmd2.ReDraw()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
 
                 Next
 
@@ -222,7 +222,7 @@ Partial Friend Class Form1
                     If DualArmMode Then
                         Cmd2.SetBothArms()
                     End If
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Next
 
                 For i = 1 To 2
@@ -233,7 +233,7 @@ Partial Friend Class Form1
                     Cmd2.CommentCommand.Comment = "**"
                     Cmd2.SetMasterArm()
                     Cmd2.ReDraw()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
 
                 Next
 
@@ -259,7 +259,7 @@ Partial Friend Class Form1
                     Cmd2.CommentCommand.Comment = "**"
                     Cmd2.SetMasterArm()
                     Cmd2.ReDraw()
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
 
                 Next
 
@@ -298,7 +298,7 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** Machine motion not converted"
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
@@ -306,7 +306,7 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** Probe tips not Converted"
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
@@ -314,7 +314,7 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** All the new laser autofeatures are extracted from a new pointcloud."
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
@@ -322,7 +322,7 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** If Scans are converted to Scans + Features, the scan commands are placed at the beginning of the partprogram."
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
@@ -330,7 +330,7 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "**"
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
@@ -338,7 +338,7 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** The new partprogram is ready to ADD all the needed Laser Scans in the top of the PP to cover al the needed areas for feature extraction"
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Catch excep As Exception
             MessageBox.Show(excep.Message, String.Format("{0} - {1}", ConstClassName, "GlobalConversionType1_Comments()"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
@@ -356,14 +356,14 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** Machine motion converted"
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
             Cmd2.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
             Cmd2.CommentCommand.Comment = "** Probe tips converted"
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             If CAxisPresent Then
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
                 Cmd2 = PCDPP2.Commands.LastCommand
@@ -371,7 +371,7 @@ Partial Friend Class Form1
                 Cmd2.CommentCommand.Comment = "** The C Axis is set to C=0 in all the tip angles"
                 Cmd2.SetMasterArm()
                 Cmd2.ReDraw()
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End If
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
@@ -379,14 +379,14 @@ Partial Friend Class Form1
             Cmd2.CommentCommand.Comment = "** All the new laser autofeatures are directly measured."
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
             Cmd2 = PCDPP2.Commands.LastCommand
             Cmd2.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
             Cmd2.CommentCommand.Comment = "** The new partprogram is ready to DEBUG. "
             Cmd2.SetMasterArm()
             Cmd2.ReDraw()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Catch excep As Exception
             MessageBox.Show(excep.Message, String.Format("{0} - {1}", ConstClassName, "GlobalConversionType2_Comments()"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -123,6 +123,14 @@ Partial Friend Class Form1
     End Sub
 
 
+    Private Sub OpenLogFileMenuItemClicked(sender As Object, e As EventArgs)
+        AppWindowView.LogfileOpenFileCommand.Execute(Nothing)
+    End Sub
+
+    Private Sub OpenLogFileFolderClicked(sender As Object, e As EventArgs)
+        AppWindowView.LogfileOpenFolderCommand.Execute(Nothing)
+    End Sub
+
 #End Region
 
 End Class

@@ -104,6 +104,35 @@ Partial Module Procedures
     End Sub
 
     ''' <summary>
+    ''' Adds a comment of Cmd1's type after the last command with the same comment type and text.
+    ''' </summary>
+    Sub CasoComments()
+        CMDs2.Add(Cmd1.Type, True)
+        Cmd2 = CMDs2.LastCommand
+        System.Windows.Forms.Application.DoEvents()
+        Cmd2.CommentCommand.CommentType = Cmd1.CommentCommand.CommentType
+        Cmd2.CommentCommand.Comment = Cmd1.CommentCommand.Comment
+    End Sub
+
+    ' The report formatting commands carry values the conversion does not name, so they are
+    ' copied whole through the clipboard.
+    Sub CasoTableFormat()
+        CasoCopyPaste_1()
+    End Sub
+
+    Sub CasoDimensionFormat()
+        CasoCopyPaste_1()
+    End Sub
+
+    Sub CasoDimensionInfo()
+        CasoCopyPaste_1()
+    End Sub
+
+    Sub CasoPointInfo()
+        CasoCopyPaste_1()
+    End Sub
+
+    ''' <summary>
     ''' BothArms takes precedence. If both the master and slave flags are set, SetMasterArm runs
     ''' last. If no arm flag is set on Cmd1, the copy is put on both arms.
     ''' </summary>

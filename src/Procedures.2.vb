@@ -32,7 +32,7 @@ Partial Module Procedures
             ' DoEvents keeps the form responsive during long COM copies. Do not let an event
             ' started from here call another of these routines, because they all share ct1, InVal,
             ' Cmd2 and X1/Y1/Z1.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_X, ct1)
             If InVal = "" Then
                 Exit For
@@ -52,7 +52,7 @@ Partial Module Procedures
 
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_J, ct1)
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_J, ct1)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_K, ct1)
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_K, ct1)
@@ -83,7 +83,7 @@ Partial Module Procedures
 
 
         For ct1 = 1 To 3
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' The origin has exactly three components, at indices 1 to 3.
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.ORIGIN, ct1)
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.ORIGIN, ct1)
@@ -98,7 +98,7 @@ Partial Module Procedures
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.HIGH_THRESHOLD, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.HIGH_THRESHOLD, 0)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.LOW_THRESHOLD, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.LOW_THRESHOLD, 0)
@@ -110,7 +110,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.TEMPX, 0)
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.TEMPY, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.TEMPY, 0)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.TEMPZ, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.TEMPZ, 0)
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.TEMPP, 0)
@@ -142,7 +142,7 @@ Partial Module Procedures
 
         'COMMON STARTER CODE FOR AXIS AND POINT DATA
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.SHOW_IDS, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.SHOW_IDS, 0)
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.START_NUM, 0)
@@ -151,7 +151,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.END_NUM, 0)
 
         For ct1 = 1 To 1000
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             ' Skip numbers are read until the first empty entry, with at most 1000 entries.
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.SKIP_NUM, ct1)
@@ -182,7 +182,7 @@ Partial Module Procedures
         CMDs2.Add(Cmd1.Type, True)
         Cmd2 = CMDs2.LastCommand
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         'READING INFORMATION ABOUT THE COMMAND
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.MODE_TYPE, 0)
@@ -192,7 +192,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.ID, 0)
 
         'CONTROL PAIR LABEL TEMPLATE-OUTPUT
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.LABEL_ID, 0)
         ' The label is written with underscores in place of spaces, e.g. "MY LABEL" becomes
         ' "MY_LABEL". Any command that jumps to this label must use the same form.
@@ -225,7 +225,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.SUB_NAME, 0)
 
         For ct1 = 1 To 1000
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             'Check for the destination command to be blank to exit the loop
 
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.DEST_EXPR, ct1)
@@ -267,7 +267,7 @@ Partial Module Procedures
         ' Exactly 30 argument slots are copied, with no stop on empty values. Arguments beyond 30
         ' are not carried over.
         For ct1 = 1 To 30
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.SRC_EXPR, ct1)
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.SRC_EXPR, ct1)
@@ -287,7 +287,7 @@ Partial Module Procedures
         Cmd2 = CMDs2.LastCommand
         Cmd2.ID = Cmd1.ID ' FOR PROGRAMMING TRANSLATIONS
         'READING INFORMATION ABOUT THE COMMAND
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.FILE_COMMAND_TYPE, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.FILE_COMMAND_TYPE, 0)
 
@@ -303,7 +303,7 @@ Partial Module Procedures
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.READ_WRITE, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.READ_WRITE, 0)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.DEST_EXPR, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.DEST_EXPR, 0)
         ' The expression form is tried first so that a variable or formula stays an expression in
@@ -338,7 +338,7 @@ Partial Module Procedures
         Cmd2 = CMDs2.LastCommand
 
         'READING INFORMATION ABOUT THE COMMAND
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.FILE_POINTER, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.FILE_POINTER, 0)
 
@@ -357,7 +357,7 @@ Partial Module Procedures
 
 
         For ct1 = 0 To 1000
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             ' This loop starts at index 0 and writes the field before the empty check. The first
             ' empty width is therefore copied too before the loop stops.
@@ -386,7 +386,7 @@ Partial Module Procedures
     Public Sub CasoContacts()
 
         If NextFeatureIsMeasPlane = True Or NextFeatureIsMeasLine = True Or NextFeatureIsMeasSET = True Then
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' Contact points are converted only when the next feature is a measured plane, line or
             ' set. Any other contact is skipped and nothing is added to the new program.
             CMDs2.InsertionPointAfter(CMD_Start_GRP)
@@ -407,7 +407,7 @@ Partial Module Procedures
 
             Cmd2.ID = CmdMemory(0).ID & "_PT_" & HitCounter
             Cmd2.FeatureCommand.AutoPH9 = False
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             ' The thickness keyword is written in the language of the running PC-DMIS. Only ES and
             ' EN are handled, so any other language leaves the thickness type at its default.
@@ -424,7 +424,7 @@ Partial Module Procedures
             End If
 
             RetVal = Cmd2.PutText("0", ENUM_FIELD_TYPES.F_THICKNESS, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             'GETTING DATA VALUES
             Cmd1.FeatureCommand.GetPoint(PCDLRN.FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
@@ -433,7 +433,7 @@ Partial Module Procedures
             Cmd2.FeatureCommand.PutPoint(PCDLRN.FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_TARG, X1, Y1, Z1)
             Cmd1.FeatureCommand.GetPoint(PCDLRN.FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
             Cmd2.FeatureCommand.PutPoint(PCDLRN.FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' Point type 1 is copied together with the centroid for the theoretical, target and
             ' measured data sets. Both use the shared X1/Y1/Z1, so each Get must directly precede
             ' its Put.
@@ -454,7 +454,7 @@ Partial Module Procedures
 
 
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             ' The snap keyword is also language dependent. With a language other than EN or ES,
             ' snap is not set.
@@ -473,7 +473,7 @@ Partial Module Procedures
 
             RetVal = Cmd2.PutText("0", ENUM_FIELD_TYPES.THEO_DEPTH, 0)
             RetVal = Cmd2.PutText("2", ENUM_FIELD_TYPES.LASER_STRIPE_OVERSCAN, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             RetVal = Cmd2.PutText("3B", ENUM_FIELD_TYPES.SCAN_MODE, 0)
 
             RetVal = Cmd2.PutText("NORMAL", ENUM_FIELD_TYPES.SENSITIVITY_MODE, 0)
@@ -515,7 +515,7 @@ Partial Module Procedures
 
         'COMMON STARTER CODE FOR AXIS AND POINT DATA
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.F_MAXACCELX, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.F_MAXACCELX, 0)
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.F_MAXACCELY, 0)
@@ -536,7 +536,7 @@ Partial Module Procedures
 
 
         For ct1 = 1 To 2
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.WORK_PLANE, ct1)
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.WORK_PLANE, ct1)
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.DISTANCE, ct1)
@@ -549,10 +549,30 @@ Partial Module Procedures
 
         CMDs2.Add(Cmd1.Type, True)
         Cmd2 = CMDs2.LastCommand
+        CopyMachineMove()
+
+    End Sub
+
+    ''' <summary>
+    ''' Copies a move met inside a scan to where the scan's points are being placed and hands the
+    ''' new command back, so the next scan's points go after it.
+    ''' </summary>
+    Public Sub CasoMachineMovesInsideAScan(ByRef InsertionPointAfterMove As Command)
+
+        Cmd2 = CMDs2.Add(Cmd1.Type, True)
+        CopyMachineMove()
+        InsertionPointAfterMove = Cmd2
+
+    End Sub
+
+    ''' <summary>
+    ''' Copies the position of the move in Cmd1 onto the move in Cmd2.
+    ''' </summary>
+    Private Sub CopyMachineMove()
 
         'COMMON STARTER CODE FOR AXIS AND POINT DATA
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Point and incremental moves carry their position in the XYZ property instead of text
         ' fields, so they are transferred as a whole.
@@ -584,7 +604,7 @@ Partial Module Procedures
 
         End If
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' The clearpoint values themselves are not copied. Only a warning is logged so the user
         ' can set them by hand.
@@ -597,6 +617,60 @@ Partial Module Procedures
 
         End If
 
+    End Sub
+
+    '***********************************************************************************************************************************************************
+    '* COMMANDS COPIED THROUGH THE CLIPBOARD
+    '***********************************************************************************************************************************************************
+
+    ''' <summary>
+    ''' Copies Cmd1 after the last command of the laser program through the edit windows'
+    ''' clipboard and leaves Cmd2 on the pasted command.
+    ''' </summary>
+    Public Sub CasoCopyPaste_1()
+
+        CMDs2.InsertionPointAfter(CMDs2.LastCommand)
+        CopyThroughClipboard()
+        Cmd2 = CMDs2.CurrentCommand
+
+    End Sub
+
+    ''' <summary>
+    ''' The source must be the active program so SelectCommand picks Cmd1; the paste goes after the
+    ''' laser program's insertion point, which then stands on the pasted command.
+    ''' </summary>
+    Private Sub CopyThroughClipboard()
+
+        PCDApp.ActivePartProgram = PCDPP1
+        PCD_EW1.CommandMode()
+        PCD_EW1.SummaryMode()
+        PCD_EW1.CommandMode()
+        CMDs1.SetCurrentCommand(Cmd1)
+        PCD_EW1.SelectCommand()
+        PCD_EW1.CopySelectedToClipboard()
+        PCDApp.ActivePartProgram = PCDPP2
+        PCD_EW2.PasteFromClipboard()
+
+    End Sub
+
+    Public Sub CasoRotAB()
+        CasoCopyPaste_1()
+    End Sub
+
+    ''' <summary>
+    ''' Copies a rotary table move met inside a scan like CasoMachineMovesInsideAScan.
+    ''' </summary>
+    Public Sub CasoRotABInsdideAScan(ByRef InsertionPointAfterMove As Command)
+        CopyThroughClipboard()
+        InsertionPointAfterMove = CMDs2.CurrentCommand
+    End Sub
+
+    Public Sub CasoMoveWristOffset()
+        CasoCopyPaste_1()
+    End Sub
+
+    Public Sub CasoMoveExclusive()
+        CasoCopyPaste_1()
     End Sub
 
 End Module

@@ -36,7 +36,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText("0", ENUM_FIELD_TYPES.F_THICKNESS)
         ' Lets the Windows Forms message loop run between automation calls so the form stays
         ' responsive.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
         'Position of  the point
@@ -49,7 +49,7 @@ Partial Module Procedures
         Cmd1.FeatureCommand.getPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
         Cmd2.FeatureCommand.putPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Slot vectors
         Cmd1.FeatureCommand.getPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
@@ -82,7 +82,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_WIDTH)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.MEAS_WIDTH)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.SLOTVEC_I)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.SLOTVEC_I)
@@ -99,7 +99,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.MEAS_SLOTVEC_K)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.TARGSLOT_K)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_DIAM, 1)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_DIAM, 1)
@@ -125,7 +125,7 @@ Partial Module Procedures
 
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_ANGLE)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.MEAS_ANGLE)
         If InVal = "" And (Cmd1.Type = OBTYPE.MEASURED_CONE Or Cmd1.Type = OBTYPE.CONTACT_CONE_FEATURE) Then
@@ -142,7 +142,7 @@ Partial Module Procedures
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.INOUT_TYPE)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.INOUT_TYPE)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If Cmd1.Type = OBTYPE.MEASURED_CYLINDER Then
 
@@ -270,7 +270,7 @@ Partial Module Procedures
 
         RetVal = Cmd2.PutText("NORMAL", ENUM_FIELD_TYPES.SENSITIVITY_MODE)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' The point cloud reference is set only when a cloud was created and the conversion type
         ' is 1.
@@ -285,7 +285,7 @@ Partial Module Procedures
 
         If Cmd1.Type = OBTYPE.MEASURED_CYLINDER And PCDMIS_Version(0).dblVersionNumber < 10 Then
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
 
             ' Adds a three-line documentation comment, framed by "**" lines, that names the
@@ -308,7 +308,7 @@ Partial Module Procedures
 
             Cmd3 = Nothing
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             WarningsFound = True
 
@@ -330,7 +330,7 @@ Partial Module Procedures
         Cmds2.Add(OBTYPE.EW_GROUP_START, True)
         Cmd3 = Cmds2.LastCommand
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' When a basic scan is next and no scan is being converted, the group keeps its default
         ' ID.
@@ -342,7 +342,7 @@ Partial Module Procedures
         If RetVal = False And strPCDMISLanguage = "ES" Then RetVal = Cmd3.PutText("SI", ENUM_FIELD_TYPES.SHOW_DETAILS)
         If strPCDMISLanguage = "EN" Then RetVal = Cmd3.PutText("YES", ENUM_FIELD_TYPES.SHOW_DETAILS)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         CMD_Start_GRP = Cmd3
         Cmd3 = Nothing
@@ -358,7 +358,7 @@ Partial Module Procedures
     ''' </summary>
     Sub CasoScanToGeneric()
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
         Cmds2.Add(OBTYPE.SET_COMMENT, True)
@@ -367,7 +367,7 @@ Partial Module Procedures
         Cmd3.CommentCommand.CommentType = ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
         Cmd3.CommentCommand.Comment = "**"
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
         Cmds2.Add(OBTYPE.SET_COMMENT, True)
@@ -380,7 +380,7 @@ Partial Module Procedures
         Cmd3.CommentCommand.CommentType = ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
         Cmd3.CommentCommand.Comment = " SCAN CONVERTED TO GENERIC FEATURE  - - - " & Cmd1.ID
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
         Cmds2.Add(OBTYPE.SET_COMMENT, True)
@@ -393,7 +393,7 @@ Partial Module Procedures
         Cmd3.CommentCommand.CommentType = ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
         Cmd3.CommentCommand.Comment = "**"
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Cmds2.Add(OBTYPE.GENERIC_CONSTRUCTION, True)
         Cmd2 = Cmds2.LastCommand
@@ -411,7 +411,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_Y)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.MEAS_Y)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.BOUNDARY_POINT_Z, 1)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_Z)
@@ -429,7 +429,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.THEO_K)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.MEAS_K)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         FileOpen(100, ConversionLogFileName, OpenMode.Append)
         PrintLine(100, "WARNING:  CMD ID =  " & Cmd1.ID & "    -  SCAN converted to GENERIC FEATURE ")
@@ -455,13 +455,13 @@ Partial Module Procedures
 
             Cmd2.ID = CmdMemory(0).ID
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             For ct1 = 1 To HitCounter
 
                 RetVal = Cmd2.PutText(CmdMemory(ct1).ID, ENUM_FIELD_TYPES.REF_ID, ct1)
                 CmdMemory(ct1) = Nothing
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
             Next ct1
 
@@ -478,7 +478,7 @@ Partial Module Procedures
 
         End If
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         If NextFeatureIsMeasLine = True Then
 
@@ -495,7 +495,7 @@ Partial Module Procedures
                 RetVal = Cmd2.PutText(CmdMemory(ct1).ID, ENUM_FIELD_TYPES.REF_ID, ct1)
                 CmdMemory(ct1) = Nothing
 
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
             Next ct1
 
@@ -522,7 +522,7 @@ Partial Module Procedures
 
                 RetVal = Cmd2.PutText(CmdMemory(ct1).ID, ENUM_FIELD_TYPES.REF_ID, ct1)
                 CmdMemory(ct1) = Nothing
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
             Next ct1
 

@@ -28,7 +28,7 @@ Partial Module Procedures
         j = 1
         CMDs2.InsertionPointAfter(CMD_Start_GRP)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
 
 NewBasicScan:
@@ -66,7 +66,7 @@ NewBasicScan:
             If strPCDMISLanguage = "EN" Then RetVal = CmdMemory(ct1).PutText("YES", ENUM_FIELD_TYPES.SNAP_TYPE, 0)
             If strPCDMISLanguage = "ES" Then RetVal = CmdMemory(ct1).PutText("SI", ENUM_FIELD_TYPES.SNAP_TYPE, 0)
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             'Theo X y Measured X
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_X, l)      'Get the Theo X point of the scan 
@@ -76,7 +76,7 @@ NewBasicScan:
             'Measured X
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.MEAS_X, l)
             RetVal = CmdMemory(ct1).PutText(InVal, ENUM_FIELD_TYPES.MEAS_X, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             'Theo Y y Measured Y
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_Y, l)
@@ -94,7 +94,7 @@ NewBasicScan:
             'Measured Z
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.MEAS_Z, l)
             RetVal = CmdMemory(ct1).PutText(InVal, ENUM_FIELD_TYPES.MEAS_Z, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             'Theo I y Measured I
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.THEO_I, l)
@@ -116,7 +116,7 @@ NewBasicScan:
             RetVal = CmdMemory(ct1).PutText(InVal, ENUM_FIELD_TYPES.MEAS_K, 0)
             RetVal = CmdMemory(ct1).PutText(InVal, ENUM_FIELD_TYPES.TARG_K, 0)
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             If strPCDMISLanguage = "EN" Then RetVal = CmdMemory(ct1).PutText("YES", ENUM_FIELD_TYPES.SNAP_TYPE, 0)
             If strPCDMISLanguage = "ES" Then RetVal = CmdMemory(ct1).PutText("SI", ENUM_FIELD_TYPES.SNAP_TYPE, 0)
@@ -130,7 +130,7 @@ NewBasicScan:
             RetVal = CmdMemory(ct1).PutText("2", ENUM_FIELD_TYPES.HORIZONTAL_CLIPPING, 0)  'Put the horizontal clip to the point feature command.
             RetVal = CmdMemory(ct1).PutText("3", ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)    'Put the vertical clip to the point feature command.
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
 
             RetVal = CmdMemory(ct1).PutText("100", ENUM_FIELD_TYPES.LASER_CLIP_UP_DIST, 0)  'Puts at 100 the upper distance clipped to the current command
@@ -140,14 +140,14 @@ NewBasicScan:
 
             RetVal = CmdMemory(ct1).PutText("2", ENUM_FIELD_TYPES.F_SPACER, 0)  'Puts at 2 the spacer
             RetVal = CmdMemory(ct1).PutText("1.5", ENUM_FIELD_TYPES.F_INDENT, 1) 'Puts at 1.5 the indent
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
 
             RetVal = CmdMemory(ct1).PutText("", ENUM_FIELD_TYPES.RMEASFEATIDX, 0)
             RetVal = CmdMemory(ct1).PutText("", ENUM_FIELD_TYPES.RMEASFEATIDY, 0)
 
             RetVal = CmdMemory(ct1).PutText("", ENUM_FIELD_TYPES.RMEASFEATIDZ, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
 
             'Si convertimos en nube, vamos asignando los puntos al objeto de nube creado antes:
@@ -166,7 +166,7 @@ NewBasicScan:
                 Form1.Label2.Refresh()
             End If
 
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
         Next ct1
 
@@ -188,7 +188,7 @@ DoAnotherScan:  '(13/01/2024)
                 CMDs2.InsertionPointAfter(InsertionPointAfterMove)
                 Repeated = False
             End If
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             GoTo NewBasicScan
 
         ElseIf Cmd1.Type = OBTYPE.END_MEASURED_FEATURE Or ThisIsABasicScanAlone = True Then
@@ -205,7 +205,7 @@ DoAnotherScan:  '(13/01/2024)
             Cmd2.ID = ScanName
 
             For ct1 = 1 To k
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 ' These names must match the IDs given to the points, or the set references
                 ' features that do not exist.
                 RetVal = Cmd2.PutText("PNT_" + CStr(ct1) + "_" + ScanName, ENUM_FIELD_TYPES.REF_ID, ct1)
@@ -264,7 +264,7 @@ DoAnotherScan:  '(13/01/2024)
             'Crea un comando nuevo del mismo tipo que el del objeto actual
             CMDs2.Add(Cmd1.Type, True)
             CMDs3 = CMDs2.CurrentCommand
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             'Cambio del Tip
             IDofNewTip = Cmd1.ActiveTipCommand.TipID

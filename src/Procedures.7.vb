@@ -39,7 +39,7 @@ Partial Module Procedures
         ' The 10000 cap bounds the loop in case GetText never returns an empty string. Reference
         ' indices are 1-based.
         For ct1 = 1 To 10000
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.REF_ID, ct1)
             ' Copying stops at the first empty reference. It also stops when an ID matches both
             ' recorded IDs. For example, references A, A, A stop at the third A, which is not
@@ -55,7 +55,7 @@ Partial Module Procedures
         ' Offsets are copied by index until the first empty one, with the same 10000 cap. Unlike
         ' references, repeated values are not checked.
         For ct1 = 1 To 10000
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             InVal = Cmd1.GetText(ENUM_FIELD_TYPES.F_OFFSET, ct1)
             If (InVal = "") Then Exit For
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.F_OFFSET, ct1)

@@ -21,7 +21,7 @@ Partial Module Procedures
         'It also changes the NOM, DEV and LOC vectors to the original ones
         'It will also convert the feature to laser point feature
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         'Copy features to Laser features
         If ConvertFeaturesToEdgePoints = True Then
@@ -46,7 +46,7 @@ Partial Module Procedures
 
         'Avoid Auto Dimention
         Cmd2.FeatureCommand.AutoPH9 = False
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         'Calculem el valor de "thickness"
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
@@ -74,7 +74,7 @@ Partial Module Procedures
             Cmd2.PutText("0", PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS_EDGE, 0)
         End If
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ' X1, Y1 and Z1 are module-level scratch values shared by every copy step, so each
         ' PutPoint must come right after the GetPoint that filled them. The theoretical values are
         ' also written as the target, while measured values are read separately.
@@ -83,7 +83,7 @@ Partial Module Procedures
         Cmd2.FeatureCommand.PutPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_TARG, X1, Y1, Z1)
         Cmd1.FeatureCommand.GetPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Cmd1.FeatureCommand.GetPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
@@ -91,7 +91,7 @@ Partial Module Procedures
         Cmd1.FeatureCommand.GetPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         '3, add snap, ref ids
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SNAP_TYPE, 0)
@@ -111,7 +111,7 @@ Partial Module Procedures
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.RMEASFEATIDZ, 0)
         RetVal = Cmd2.PutText(InVal, PCDLRN.ENUM_FIELD_TYPES.RMEASFEATIDZ, 0)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         '4, add depth, strip overscan, clipping data and scan mode:
         RetVal = Cmd2.PutText("0", PCDLRN.ENUM_FIELD_TYPES.THEO_DEPTH, 0)
@@ -124,7 +124,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText("100", PCDLRN.ENUM_FIELD_TYPES.LASER_CLIP_RIGHT_DIST, 0)
 
         'complete pointcloud reference
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ' REF_ID is only filled when a point cloud exists and GlobalConversionType is 1. Otherwise
         ' the new feature keeps whatever reference it was created with.
         If PointCloudCreated = True And GlobalConversionType = 1 Then
@@ -203,13 +203,13 @@ Partial Module Procedures
         'This subroutine converts Edge feature into Laser Edge Point feature
         Dim mythickness As String = ""
         Dim mythicknessEdge As String = ""
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         CMDs2.Add(OBTYPE.LASER_EDGE_POINT_FEATURE, True)
         Cmd2 = CMDs2.LastCommand
         Cmd2.ID = Cmd1.ID
         'Avoid Auto Dimention
         Cmd2.FeatureCommand.AutoPH9 = False
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         'Calculem el valor de "thickness"
         mythickness = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
@@ -237,13 +237,13 @@ Partial Module Procedures
             RetVal = Cmd2.PutText(InVal, PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS_EDGE, 0)
         End If
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Cmd1.FeatureCommand.GetPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_TARG, X1, Y1, Z1)
         Cmd1.FeatureCommand.GetPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(FPOINT_TYPES.FPOINT_CENTROID, FDATA_DATASET.FDATA_MEAS, X1, Y1, Z1)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Cmd1.FeatureCommand.GetPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
         Cmd2.FeatureCommand.PutPoint(CType(1, FPOINT_TYPES), FDATA_DATASET.FDATA_THEO, X1, Y1, Z1)
@@ -264,7 +264,7 @@ Partial Module Procedures
         RetVal = Cmd2.PutText(InVal, PCDLRN.ENUM_FIELD_TYPES.RMEASFEATIDY, 0)
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.RMEASFEATIDZ, 0)
         RetVal = Cmd2.PutText(InVal, PCDLRN.ENUM_FIELD_TYPES.RMEASFEATIDZ, 0)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         '4, add depth, strip overscan, clipping data and scan mode:
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_DEPTH, 0)
@@ -272,14 +272,14 @@ Partial Module Procedures
         RetVal = Cmd2.PutText("2", PCDLRN.ENUM_FIELD_TYPES.LASER_STRIPE_OVERSCAN, 0)
         RetVal = Cmd2.PutText("3B", PCDLRN.ENUM_FIELD_TYPES.SCAN_MODE, 0)
         RetVal = Cmd2.PutText("NORMAL", PCDLRN.ENUM_FIELD_TYPES.SENSITIVITY_MODE, 0)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Automatic edge clipping uses horizontal 1, vertical 3, spacer 2 and indent 3.5. These
         ' match what CasoPoints sets for a converted point.
         If ClippingParametersAuto = True Then
             RetVal = Cmd2.PutText("1", PCDLRN.ENUM_FIELD_TYPES.HORIZONTAL_CLIPPING, 0)
             RetVal = Cmd2.PutText("3", PCDLRN.ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             RetVal = Cmd2.PutText("2", PCDLRN.ENUM_FIELD_TYPES.F_SPACER, 0)
             RetVal = Cmd2.PutText("3.5", PCDLRN.ENUM_FIELD_TYPES.THEO_LENGTH, 0)
         Else
@@ -287,7 +287,7 @@ Partial Module Procedures
             ' which CasoPoints never uses.
             RetVal = Cmd2.PutText(HCEdgePoints, PCDLRN.ENUM_FIELD_TYPES.HORIZONTAL_CLIPPING, 0)
             RetVal = Cmd2.PutText(VCEdgePoints, PCDLRN.ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             RetVal = Cmd2.PutText(SpacerEdgePoints, PCDLRN.ENUM_FIELD_TYPES.F_SPACER, 0)
             RetVal = Cmd2.PutText(IndentEdgePoints, PCDLRN.ENUM_FIELD_TYPES.THEO_LENGTH, 0)
         End If

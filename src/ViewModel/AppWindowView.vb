@@ -149,15 +149,15 @@ Namespace ViewModel
                 Dim arrayNames As String() = ccReg.GetSubKeyNames()
 
                 For Each itemName As String In arrayNames
-                    ' Only keys like "PCDLRN.Application.14.0" are considered; lfitemName becomes
-                    ' "14.0".
-                    If (Not itemName.StartsWith("PCDLRN.Application.")) Then
+                    ' Only keys like "PCDLRN.Application.14.0" are considered, in any case as the
+                    ' registry itself ignores it; lfitemName becomes "14.0".
+                    If (Not itemName.StartsWith("PCDLRN.Application.", StringComparison.OrdinalIgnoreCase)) Then
                         Continue For
                     End If
 
-                    Dim lfitemName = itemName.Replace("PCDLRN.Application.", "")
+                    Dim lfitemName = Replace(itemName, "PCDLRN.Application.", "", Compare:=CompareMethod.Text)
 
-                    Dim lfRegKey = My.Computer.Registry.ClassesRoot.OpenSubKey("\" & itemName & "\CLSID", False)
+                    Dim lfRegKey = My.Computer.Registry.ClassesRoot.OpenSubKey(itemName & "\CLSID", False)
                     If lfRegKey Is Nothing Then
                         Continue For
                     End If
