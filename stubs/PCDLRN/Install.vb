@@ -75,11 +75,14 @@ End Namespace
 
 Namespace Shell
 
-    ''' <summary>The system shell: opens a file the way the desktop does.</summary>
+    ''' <summary>
+    ''' The system shell: opens a file with the desktop's opener, xdg-open (Mono's own shell
+    ''' execute does not reach it).
+    ''' </summary>
     <ProgId("Shell.Application")>
     Public Class Application
         Public Sub ShellExecute(file As String, arguments As String, folder As String, verb As String, show As Integer)
-            Process.Start(New ProcessStartInfo(file, arguments) With {.UseShellExecute = True, .WorkingDirectory = folder, .Verb = verb})
+            Process.Start(New ProcessStartInfo("xdg-open", """" & file & """") With {.UseShellExecute = False, .WorkingDirectory = folder})
         End Sub
     End Class
 End Namespace
