@@ -6,7 +6,7 @@ Imports LaserConverter.ViewModel
 
 ''' <summary>
 ''' Installs the host stand-in in the folder the tests run in, as the README's start does
-''' ("mono PCDLRN.exe /regserver", without MONO_IOMAP), with one probe file, and opens the main
+''' ("mono PCDLRN.exe /regserver", without MONO_IOMAP), with probe files, and opens the main
 ''' window once on the UI thread.
 ''' </summary>
 Public Class HostFixture
@@ -16,7 +16,10 @@ Public Class HostFixture
         Dim install As New ProcessStartInfo("mono", "PCDLRN.exe /regserver " & ProbeFolder) With {.UseShellExecute = False}
         install.EnvironmentVariables.Remove("MONO_IOMAP")
         Process.Start(install).WaitForExit()
+        ' A probe file's first line is its tip for the stand-in: a C axis, a portable arm.
         File.WriteAllText(Path.Combine(ProbeFolder, "LASER.PRB"), "")
+        File.WriteAllText(Path.Combine(ProbeFolder, "CAXIS.PRB"), "T1A0B0C0")
+        File.WriteAllText(Path.Combine(ProbeFolder, "PORTABLE.PRB"), "TIP1")
         UiThread.Run(Sub() MainForm.Show())
     End Sub
 

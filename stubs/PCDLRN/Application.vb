@@ -56,17 +56,23 @@ Namespace PCDLRN
 
         ''' <summary>
         ''' A new active program whose file is written at once: an alignment, the manual/DCC mode,
-        ''' the load of the probe file and its tip.
+        ''' the load of the probe file and the probe's tip.
         ''' </summary>
         Public Function Add(fileName As String, units As UNITTYPE, machine As String, probeFile As String) As PartProgram
             Dim program As New PartProgram(App, fileName, True) With {.Units = units}
             program.Commands.Add(OBTYPE.START_ALIGN, True).ID = "A0"
             program.Commands.Add(OBTYPE.MAN_DCC_MODE, True).PutText("MANUAL", ENUM_FIELD_TYPES.MODE_TYPE)
             program.Commands.Add(OBTYPE.GET_PROBE_DATA, True).LoadProbeCommand.FileName = probeFile
-            program.Commands.Add(OBTYPE.SET_ACTIVE_TIP, True).ID = "T1A0B0"
+            program.Commands.Add(OBTYPE.SET_ACTIVE_TIP, True).ID = ProbeTip(probeFile)
             program.Save()
             App.ActivePartProgram = program
             Return program
+        End Function
+
+        ''' <summary>The probe file's tip: its first line, T1A0B0 when the file is empty or not found.</summary>
+        Private Shared Function ProbeTip(probeFile As String) As String
+            Dim lines = If(IO.File.Exists(probeFile), IO.File.ReadAllLines(probeFile), {})
+            Return If(lines.Length > 0 AndAlso lines(0).Trim() <> "", lines(0).Trim(), "T1A0B0")
         End Function
     End Class
 

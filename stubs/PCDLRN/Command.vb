@@ -137,7 +137,7 @@ Namespace PCDLRN
 
         Public Property ShowIDOnCad As Boolean
             Get
-                Return Node.Text("ShowIDOnCad") <> "NO"
+                Return Node.Text("ShowIDOnCad") = "YES"
             End Get
             Set(value As Boolean)
                 Node.Values("ShowIDOnCad") = If(value, "YES", "NO")
