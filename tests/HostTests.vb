@@ -237,7 +237,7 @@ Public Class HostTests
                 MainForm.CheckBox3.Checked = True
                 MainForm.OpenPPLaserCommand.PerformClick()
                 Dim expected As New List(Of String) From {"START_ALIGN A1", "MAN_DCC_MODE", "GET_PROBE_DATA", "SET_ACTIVE_TIP T1A0B0",
-                    "GET_PROBE_DATA", "SET_ACTIVE_TIP T1A0B0", "SET_COMMENT Sample part: a plane, a circle, a point, a scan and a distance",
+                    "GET_PROBE_DATA", "SET_ACTIVE_TIP T1A0B0", "SET_COMMENT Sample part: a plane, a circle, a point, a line, a scan and a distance",
                     "LABEL_CMD CLOUD", "CONTACT_PLANE_FEATURE PLN1", "CONTACT_CIRCLE_FEATURE CIR1", "MOVE_POINT", "LABEL_CMD CONV_START",
                     "GET_PROBE_DATA", "SET_ACTIVE_TIP T1A0B0"}
                 Assert.Equal(expected, Listing(PCDPP2.Commands).Take(expected.Count))

@@ -35,14 +35,15 @@ Friend Module Steps
     End Sub
 
     ''' <summary>
-    ''' Opens a copy of the sample tactile program, in a new folder, through the program's file
-    ''' dialog: the dialog is closed as soon as it shows, and the program reads the name it holds.
+    ''' Opens a tactile program, the sample or one of the given text, from a new folder, through
+    ''' the program's file dialog: the dialog is closed as soon as it shows, and the program reads
+    ''' the name it holds.
     ''' </summary>
-    Function OpenSample() As String
+    Function OpenSample(Optional programText As String = Nothing) As String
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
         Dim file = Path.Combine(folder, "sample.prg")
-        IO.File.Copy(Path.Combine("Sample", "sample.prg"), file)
+        IO.File.WriteAllText(file, If(programText, IO.File.ReadAllText(Path.Combine("Sample", "sample.prg"))))
         MainForm.CommonDialog1Open.FileName = file
         Dim closer As New Timer With {.Interval = 50}
         AddHandler closer.Tick, Sub()
@@ -75,5 +76,13 @@ Friend Module Steps
 
     Function FirstOfType(commands As PCDLRN.Commands, type As PCDLRN.OBTYPE) As PCDLRN.Command
         Return Enumerable.Range(1, commands.Count).Select(Function(i) commands.Item(i)).First(Function(c) c.Type = type)
+    End Function
+
+    ''' <summary>Whether two handles stand on the same command.</summary>
+    Function SameCommand(first As PCDLRN.Command, second As PCDLRN.Command) As Boolean
+        Dim firstHigh, firstLow, secondHigh, secondLow As Integer
+        first.GetUniqueID(firstHigh, firstLow)
+        second.GetUniqueID(secondHigh, secondLow)
+        Return firstHigh = secondHigh AndAlso firstLow = secondLow
     End Function
 End Module

@@ -14,7 +14,7 @@ SET_ACTIVE_TIP T1A0B0
 
 SET_COMMENT
     CommentType=PCD_COMMENT_DOCUMENTATION
-    COMMENT_FIELD=Sample part: a plane, a circle, a point, a scan and a distance
+    COMMENT_FIELD=Sample part: a plane, a circle, a point, a line, a scan and a distance
 
 LABEL_CMD CLOUD
 
@@ -62,6 +62,11 @@ CONTACT_VECTOR_POINT_FEATURE PNT1
     F_THICKNESS=0
     FPOINT_CENTROID/FDATA_THEO=20,80,0
     FPOINT_CENTROID/FDATA_MEAS=20,80,0.02
+
+CONST_BF_LINE LIN1
+    REF_ID#1=CIR1
+    REF_ID#2=PNT1
+    FPOINT_CENTROID/FDATA_THEO=35,65,0
 
 DCCSCAN_OBJECT SCN1
     F_THICKNESS#1=0
