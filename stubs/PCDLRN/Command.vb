@@ -31,12 +31,6 @@ Namespace PCDLRN
             Return If(Values.TryGetValue(key, value), value, "")
         End Function
 
-        Friend ReadOnly Property IsAlignment As Boolean
-            Get
-                Return Type.ToString().EndsWith("_ALIGN")
-            End Get
-        End Property
-
         Friend Function Clone() As CommandNode
             Return New CommandNode(Type) With {.Arm = Arm, .Marked = Marked, .Values = New Dictionary(Of String, String)(Values)}
         End Function

@@ -23,8 +23,8 @@ Namespace PCDLRN
             Return 0
         End Function
 
-        Public Sub Register(probeFolder As String)
-            Directory.CreateDirectory(probeFolder)
+        Private Sub Register(probeFolder As String)
+            If probeFolder <> "" Then Directory.CreateDirectory(probeFolder)
             For Each type In GetType(Install).Assembly.GetTypes().Where(Function(t) t.IsSubclassOf(GetType(Application)))
                 Dim progId = type.GetCustomAttribute(Of ProgIdAttribute)().Value
                 Dim clsid = "{" & type.GUID.ToString().ToUpperInvariant() & "}"

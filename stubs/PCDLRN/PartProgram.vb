@@ -45,10 +45,10 @@ Namespace PCDLRN
             If App.ActivePartProgram Is Me Then App.ActivePartProgram = Nothing
         End Sub
 
-        ''' <summary>The last alignment command of the program.</summary>
+        ''' <summary>The alignment that holds at the program's end: its last start or recall of one.</summary>
         Public ReadOnly Property CurrentAlignment As Command
             Get
-                Dim node = Nodes.LastOrDefault(Function(n) n.IsAlignment)
+                Dim node = Nodes.LastOrDefault(Function(n) n.Type = OBTYPE.START_ALIGN OrElse n.Type = OBTYPE.RECALL_ALIGN)
                 Return If(node Is Nothing, Nothing, New Command(Me, node))
             End Get
         End Property
