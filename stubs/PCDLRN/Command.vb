@@ -244,7 +244,7 @@ Namespace PCDLRN
             End Get
         End Property
 
-        ''' <summary>A value kept under a property's own name, read as a number.</summary>
+        ''' <summary>A stored value (a field or a property's own name) read as a number, 0 when unset.</summary>
         Friend Function Number(name As String) As Double
             Dim text = Node.Text(name)
             Return If(text = "", 0, Double.Parse(text, CultureInfo.InvariantCulture))

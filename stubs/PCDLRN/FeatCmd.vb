@@ -97,12 +97,11 @@ Namespace PCDLRN
         End Property
 
         Private Function Field(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As Double
-            Dim text = Cmd.GetText(type, index)
-            Return If(text = "", 0, Double.Parse(text, CultureInfo.InvariantCulture))
+            Return Cmd.Number(Command.Key(type, index))
         End Function
 
         Private Sub SetField(type As ENUM_FIELD_TYPES, number As Double)
-            Cmd.PutText(number.ToString(CultureInfo.InvariantCulture), type)
+            Cmd.SetNumber(Command.Key(type, 0), number)
         End Sub
     End Class
 End Namespace
