@@ -263,7 +263,7 @@ Partial Friend Class Form1
 			' Repeats until no part program is open. Cancel drops the instance and reports an
 			' error to the caller.
 			Do While Found
-				i = MsgBox("There can't be a program opened in PC●DMIS to start conversion." & vbCrLf & "Please close all open programs NOW, before clicking OK in this dialog.     ", vbOKCancel + vbYesNo + vbCritical + vbQuestion)
+				i = MsgBox("There can't be a program opened in PC●DMIS to start conversion." & vbCrLf & "Please close all open programs NOW, before clicking OK in this dialog.     ", vbOKCancel + vbCritical)
 				If i = vbCancel Then
 					PCDApp = Nothing
 					ErrorOpening = True
@@ -278,6 +278,8 @@ Partial Friend Class Form1
 
 		Catch ex As Exception
 			MessageBox.Show(ex.Message, "Create_Object", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+			PCDVersionsCombobox.Enabled = True
+			ErrorOpening = True
 		End Try
 	End Sub
 

@@ -173,6 +173,15 @@ Partial Class Form1
 
                 ' The clipboard receives whatever SelectCommand marked during the loop above.
                 PCD_EW1.CopySelectedToClipboard()
+                ' The source's ITER_ALIGN commands get their saved values back once they are copied.
+                For ccc = 3 To CMDs1.Count
+                    If cl1 = cl Then Exit For
+                    cmmd = CMDs1.Item(ccc)
+                    If cmmd.Type = PCDLRN.OBTYPE.ITER_ALIGN Then
+                        RetVal = cmmd.PutText(arr(cl1), PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
+                        cl1 = cl1 + 1
+                    End If
+                Next
                 PCDApp.ActivePartProgram = PCDPP2
                 ' The paste goes after the last command, behind the probe and tip commands already
                 ' in the new program.

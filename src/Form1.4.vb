@@ -280,9 +280,8 @@ Partial Friend Class Form1
 
             End If
         Catch excep As Exception
-            ' OpenError is left False here, so the caller treats a failure raised after the
-            ' existence check as a successful open.
             MessageBox.Show(excep.Message, String.Format("{0} - {1}", ConstClassName, "OpenPartProgram2FullConversion()"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            OpenError = True
         End Try
     End Sub
 
@@ -405,8 +404,9 @@ Partial Friend Class Form1
         OpenPPTactileCommand.Enabled = False
         CommonDialog1Open.Filter = "PC●DMIS Partprograms | *.prg"
 
-        CommonDialog1Open.ShowDialog()
-        ' An empty file name ends the handler without touching the source program.
+        If CommonDialog1Open.ShowDialog() = DialogResult.Cancel Then CommonDialog1Open.FileName = ""
+        ' A cancelled dialog or an empty file name ends the handler without touching the source
+        ' program.
         If CommonDialog1Open.FileName = "" Then
             OpenPPTactileCommand.Enabled = True
             Exit Sub
@@ -461,7 +461,7 @@ Partial Friend Class Form1
 
             ' Removes an earlier Mode 1 output so the existence check in the open routines does
             ' not stop a Mode 1 run.
-            If Not String.IsNullOrEmpty(LaserPPNameMode1) Then
+            If GlobalConversionType = 1 And Not String.IsNullOrEmpty(LaserPPNameMode1) Then
                 With New FileInfo(LaserPPNameMode1)
                     If .Exists Then
                         .Delete()

@@ -1160,7 +1160,7 @@ Partial Friend Class Form1
             ' CurrentTime was last set in the loop, so the end time and duration are taken at the
             ' last converted command.
             PrintLine(100, "Conversion END on " + Format(CurrentTime, "HH:mm:ss"))
-            PrintLine(100, "Processed " + CStr(int1) + " PC-DMIS commands in " + Format(Date.FromOADate(CurrentTime.ToOADate - StartTime.ToOADate), "H:mm:ss"))
+            PrintLine(100, "Processed " + CStr(int1 - 1) + " PC-DMIS commands in " + Format(Date.FromOADate(CurrentTime.ToOADate - StartTime.ToOADate), "H:mm:ss"))
             FileClose(100)
 
             ' The message box matches the outcome written to the log above.

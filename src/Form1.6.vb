@@ -144,9 +144,8 @@ Partial Friend Class Form1
 
                 Dim InstallationFolder As String
 
-                ' Replace is case-sensitive, so the folder is trimmed only when the path ends in
-                ' exactly \PCDLRN.exe.
-                InstallationFolder = installedVersion.VersionFullPath.Replace("\PCDLRN.exe", "")
+                ' The executable name is trimmed in any letter case, as the registry scan accepts it.
+                InstallationFolder = Replace(installedVersion.VersionFullPath, "\PCDLRN.exe", "", Compare:=CompareMethod.Text)
                 Dim tokens As String() = InstallationFolder.Split("\"c)
                 Dim VersionName As String
                 ' The last folder name becomes the version name, for example ...\Apps\V5 gives V5.
@@ -341,7 +340,7 @@ Partial Friend Class Form1
 		TextBox10.Text = CStr(dummy)
 
 		If Val(TextBox10.Text) = 0 Then
-			TextBox10.Text = "1.5"
+			TextBox10.Text = "3.5"
 		End If
 
 		'Manual Clipping Plane and edge points values
@@ -354,7 +353,7 @@ Partial Friend Class Form1
 		TextBox9.Text = CStr(dummy)
 
 		If Val(TextBox9.Text) = 0 Then
-			TextBox9.Text = "3"
+			TextBox9.Text = "2"
 		End If
 
 		'Manual Clipping Plane and edge points values
@@ -436,7 +435,7 @@ Partial Friend Class Form1
 		TextBox7.Text = CStr(dummy)
 
 		If Val(TextBox7.Text) = 0 Then
-			TextBox7.Text = "3"
+			TextBox7.Text = "10"
 		End If
 
 		'Manual Clipping Plane and edge points values
@@ -782,7 +781,7 @@ Partial Friend Class Form1
                 ' disabled through their container.
                 For Each item As Control In Me.Controls
                     Dim o As Type = item.[GetType]()
-                    If String.Equals(o.Name, NameOf(MenuStrip)) Then
+                    If String.Equals(o.Name, NameOf(MenuStrip)) AndAlso Diagnostics.Debugger.IsAttached Then
                         Diagnostics.Debugger.Break()
                     End If
 
@@ -790,7 +789,7 @@ Partial Friend Class Form1
                     Select Case (o.Name)
 #Enable Warning BC42016
                         Case NameOf(MenuStrip)
-                            Diagnostics.Debugger.Break()
+                            If Diagnostics.Debugger.IsAttached Then Diagnostics.Debugger.Break()
                             Continue For
                     End Select
 

@@ -497,11 +497,11 @@ Partial Module Procedures
         For ct1 = 1 To 1000
             System.Windows.Forms.Application.DoEvents()
 
-            InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+            InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, ct1)
 
             If InVal = "" Then Exit For
 
-            RetVal = Cmd2.PutText(InVal, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+            RetVal = Cmd2.PutText(InVal, PCDLRN.ENUM_FIELD_TYPES.REF_ID, ct1)
         Next
 
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.COP_BOOLEANTYPE, 0)

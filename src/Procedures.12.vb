@@ -276,8 +276,9 @@ Partial Module Procedures
     End Sub
 
     ''' <summary>
-    ''' Returns through dblAngle. Worked example: diameters 20 and 10 with length 50 give a
-    ''' delta of 10 and a ratio of 5. Tan of 5 degrees is 0.0875, so the result is about 11.43.
+    ''' Returns the cone's included angle in degrees through dblAngle. Worked example: diameters
+    ''' 20 and 10 with length 50 give a delta of 10, half of it over the length is 0.1, and twice
+    ''' its arctangent is about 11.42.
     ''' </summary>
     Public Sub CalculoAnguloCono(ByRef PCDCmd As PCDLRN.Command, ByRef dblAngle As Double)
         Dim dblDiameterA As Double = 0
@@ -296,12 +297,11 @@ Partial Module Procedures
         dblDiameterA = CDbl(DiameterAString)
         dblDiameterB = CDbl(DiameterBString)
         dblLength = CDbl(LengthString)
-        ' Equal diameters give a delta of zero. The Double division then yields infinity
-        ' rather than raising an error.
-        dblDeltaDiametro = dblDiameterA - dblDiameterB
-        dblOpposite = dblLength / dblDeltaDiametro
-        dblDegrees = Tan(dblOpposite * PI / 180)
-        dblAngle = 1 / dblDegrees
+        ' Either diameter may be the larger one, and equal diameters give an angle of zero.
+        dblDeltaDiametro = Abs(dblDiameterA - dblDiameterB)
+        dblOpposite = dblDeltaDiametro / 2 / dblLength
+        dblDegrees = Atan(dblOpposite) * 180 / PI
+        dblAngle = 2 * dblDegrees
     End Sub
 
     ''' <summary>

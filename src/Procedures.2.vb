@@ -114,6 +114,7 @@ Partial Module Procedures
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.TEMPZ, 0)
         RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.TEMPZ, 0)
         InVal = Cmd1.GetText(ENUM_FIELD_TYPES.TEMPP, 0)
+        RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.TEMPP, 0)
 
         'COMMON CODE ENDING
 
@@ -372,7 +373,7 @@ Partial Module Procedures
                 Exit For
             End If
 
-            InVal = Cmd1.GetText(ENUM_FIELD_TYPES.DIGIT_COUNT, 0)
+            InVal = Cmd1.GetText(ENUM_FIELD_TYPES.DIGIT_COUNT, ct1)
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.DIGIT_COUNT, ct1)
 
         Next

@@ -49,10 +49,10 @@ NewBasicScan:
             ' group.
             CmdMemory(ct1).ID = "PNT_" + CStr(ct1) + "_" + ScanName
 
-            ' A thickness that converts to zero gives the no-thickness type with 0, and any other
-            ' value is written as theoretical thickness. CShort throws on text that is not a
-            ' number in Short range.
-            If CShort(ScanThiknessValue) = 0 Then
+            ' A thickness of zero gives the no-thickness type with 0, and any other value, 0.3
+            ' included, is written as theoretical thickness. CDbl throws on text that is not a
+            ' number.
+            If CDbl(ScanThiknessValue) = 0 Then
                 ' Keyword text depends on the interface language, and with a language other than
                 ' ES or EN no thickness type or snap is written.
                 If strPCDMISLanguage = "ES" Then RetVal = CmdMemory(ct1).PutText("ESPESOR_NING", ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
@@ -200,8 +200,7 @@ DoAnotherScan:  '(13/01/2024)
             CMDs2.InsertionPointAfter(CMD_End_GRP)
             RetVal = CMD_Start_GRP.PutText("NO", ENUM_FIELD_TYPES.SHOW_DETAILS, 0)  'Puts "NO"
 
-            CMDs2.Add(OBTYPE.CONST_SET, True)     'New Comand "const_set"
-            Cmd2 = CMDs2.LastCommand
+            Cmd2 = CMDs2.Add(OBTYPE.CONST_SET, True)     'New Comand "const_set"
             Cmd2.ID = ScanName
 
             For ct1 = 1 To k

@@ -280,7 +280,7 @@ Partial Module Procedures
                     RetVal = Cmd2.PutText(Math.Round(CDbl(InVal) * 0.75 / 2, 1), PCDLRN.ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
                 End If
                 RetVal = Cmd2.PutText("8", PCDLRN.ENUM_FIELD_TYPES.HORIZONTAL_CLIPPING, 0)
-                RetVal = Cmd2.PutText("6", PCDLRN.ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
+                RetVal = Cmd2.PutText("6", PCDLRN.ENUM_FIELD_TYPES.LASER_STRIPE_OVERSCAN, 0)
             End If
 
         Else

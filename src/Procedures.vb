@@ -212,8 +212,8 @@ Partial Module Procedures
   End Sub
 
   ''' <summary>
-  ''' This fills parallel tables: KeyToRead(i) is a plugin release key, and KeyToOpen(i) is a
-  ''' PluginsLocation path built from one of the KeyToRead entries. Index 0 and indices never
+  ''' This fills parallel tables: KeyToRead(i) is a plugin release key, and KeyToOpen(i) is the
+  ''' PluginsLocation path under that same key. Index 0 and indices never
   ''' assigned stay Nothing, so readers must skip them.
   ''' </summary>
   Public Sub DefineKeys()
@@ -242,61 +242,61 @@ Partial Module Procedures
 
     KeyToRead(5) =
         "SOFTWARE\Wow6432Node\WAI\PC-DMIS\2014.1\PLUGINS\Release\32-bit"
-    KeyToOpen(5) = KeyToRead(3) & "\PluginsLocation"
+    KeyToOpen(5) = KeyToRead(5) & "\PluginsLocation"
 
     KeyToRead(6) =
         "SOFTWARE\Wow6432Node\WAI\PC-DMIS\2014.1\PLUGINS\Release\64-bit"
-    KeyToOpen(6) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(6) = KeyToRead(6) & "\PluginsLocation"
 
     KeyToRead(7) =
         "SOFTWARE\Wow6432Node\WAI\PC-DMIS\2015.0\PLUGINS\Release\32-bit"
-    KeyToOpen(7) = KeyToRead(3) & "\PluginsLocation"
+    KeyToOpen(7) = KeyToRead(7) & "\PluginsLocation"
 
     KeyToRead(8) =
         "SOFTWARE\Wow6432Node\WAI\PC-DMIS\2015.0\PLUGINS\Release\64-bit"
-    KeyToOpen(8) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(8) = KeyToRead(8) & "\PluginsLocation"
 
     KeyToRead(9) =
         "SOFTWARE\Wow6432Node\WAI\PC-DMIS\2015.1\PLUGINS\Release\32-bit"
-    KeyToOpen(9) = KeyToRead(3) & "\PluginsLocation"
+    KeyToOpen(9) = KeyToRead(9) & "\PluginsLocation"
 
     KeyToRead(10) =
         "SOFTWARE\Wow6432Node\WAI\PC-DMIS\2015.1\PLUGINS\Release\64-bit"
-    KeyToOpen(10) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(10) = KeyToRead(10) & "\PluginsLocation"
 
 
     ' From this entry on, the vendor segment of the key is Hexagon instead of WAI.
     KeyToRead(11) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2016.0\PLUGINS\Release\32-bit"
-    KeyToOpen(11) = KeyToRead(3) & "\PluginsLocation"
+    KeyToOpen(11) = KeyToRead(11) & "\PluginsLocation"
 
     KeyToRead(12) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2016.0\PLUGINS\Release\64-bit"
-    KeyToOpen(12) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(12) = KeyToRead(12) & "\PluginsLocation"
 
     KeyToRead(13) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2017 R1\PLUGINS\Release\32-bit"
-    KeyToOpen(13) = KeyToRead(3) & "\PluginsLocation"
+    KeyToOpen(13) = KeyToRead(13) & "\PluginsLocation"
 
     KeyToRead(14) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2017 R1\PLUGINS\Release\64-bit"
-    KeyToOpen(14) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(14) = KeyToRead(14) & "\PluginsLocation"
 
     KeyToRead(15) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2017 R2\PLUGINS\Release\32-bit"
-    KeyToOpen(15) = KeyToRead(3) & "\PluginsLocation"
+    KeyToOpen(15) = KeyToRead(15) & "\PluginsLocation"
 
     KeyToRead(16) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2017 R2\PLUGINS\Release\64-bit"
-    KeyToOpen(16) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(16) = KeyToRead(16) & "\PluginsLocation"
 
     KeyToRead(18) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2018 R1\PLUGINS\Release\64-bit"
-    KeyToOpen(18) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(18) = KeyToRead(18) & "\PluginsLocation"
 
     KeyToRead(19) =
     "SOFTWARE\Wow6432Node\Hexagon\PC-DMIS\2018 R2\PLUGINS\Release\64-bit"
-    KeyToOpen(19) = KeyToRead(4) & "\PluginsLocation"
+    KeyToOpen(19) = KeyToRead(19) & "\PluginsLocation"
 
   End Sub
 
@@ -351,9 +351,8 @@ Partial Module Procedures
             EndMeasureCommand(ScanCommandCounter + 1) = False
           End If
         Else
-          ' If nothing follows a scan, the sub returns at once, so the closing "#" is not logged
-          ' and the progress bar keeps its last value.
-          Exit Sub
+          ' If nothing follows a scan, it is the last command and the search ends here.
+          Exit For
         End If
 
       End If

@@ -49,6 +49,41 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub ConesAndCylindersTakeTheirAngleAndVerticalClippingFromTheirSize()
+        UiThread.Run(
+            Sub()
+                StartAt("CON1", "UNITS=MM" & vbLf & "START_ALIGN A1" & vbLf & "LABEL_CMD CLOUD" & vbLf &
+                                "MEASURED_CONE CON1" & vbLf & "    THEO_DIAM#1=20" & vbLf & "    THEO_DIAM#2=40" & vbLf & "    THEO_LENGTH=10" & vbLf &
+                                "CONTACT_CYLINDER_FEATURE CYL1" & vbLf & "    THEO_LENGTH=40" & vbLf)
+                CasoRoundFeaturesFromMeasured()
+                Assert.Equal(90, CDbl(Cmd2.GetText(ENUM_FIELD_TYPES.THEO_ANGLE)), 6)
+                Cmd1 = CMDs1.Item("CYL1")
+                CasoRoundFeatures()
+                Assert.Equal("15", Cmd2.GetText(ENUM_FIELD_TYPES.VERTICAL_CLIPPING))
+                Assert.Equal("8", Cmd2.GetText(ENUM_FIELD_TYPES.HORIZONTAL_CLIPPING))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CommandsCopiedFieldByFieldKeepEveryIndexedValue()
+        UiThread.Run(
+            Sub()
+                StartAt("TC1", "UNITS=MM" & vbLf & "START_ALIGN A1" & vbLf & "LABEL_CMD CLOUD" & vbLf &
+                               "TEMP_COMP TC1" & vbLf & "    TEMPP=2" & vbLf &
+                               "97 DMIS1" & vbLf & "    FIELD_WIDTH=8" & vbLf & "    DIGIT_COUNT=3" & vbLf & "    FIELD_WIDTH#1=10" & vbLf & "    DIGIT_COUNT#1=5" & vbLf &
+                               "POINTCLOUD COP1" & vbLf & "    REF_ID#1=CLD1" & vbLf & "    REF_ID#2=CLD2" & vbLf)
+                CasoThermalComp()
+                Assert.Equal("2", Cmd2.GetText(ENUM_FIELD_TYPES.TEMPP))
+                Cmd1 = CMDs1.Item("DMIS1")
+                CasoDMISFile()
+                Assert.Equal({"3", "5"}, {Cmd2.GetText(ENUM_FIELD_TYPES.DIGIT_COUNT), Cmd2.GetText(ENUM_FIELD_TYPES.DIGIT_COUNT, 1)})
+                Cmd1 = CMDs1.Item("COP1")
+                CasoPointcloudOperator()
+                Assert.Equal({"CLD1", "CLD2"}, {Cmd2.GetText(ENUM_FIELD_TYPES.REF_ID, 1), Cmd2.GetText(ENUM_FIELD_TYPES.REF_ID, 2)})
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CommentsKeepTheirTypeAndText()
         UiThread.Run(
             Sub()
@@ -114,11 +149,13 @@ Public Class ConversionTests
                 Cmd1 = CMDs1.Item(4)
                 int1 = 4
                 CasoMeasuredPlaneLineSet()
+                CMDs2.InsertionPointAfter(CMDs2.LastCommand)
+                CMDs2.Add(OBTYPE.SET_COMMENT, True)
                 CreateAllThePointsOfBasicScans()
                 Assert.Equal({"EW_GROUP_START S1_GRP", "LASER_SURFACE_POINT_FEATURE PNT_1_S1", "LASER_SURFACE_POINT_FEATURE PNT_2_S1",
                               "LASER_SURFACE_POINT_FEATURE PNT_3_S1", "MOVE_POINT", "LASER_SURFACE_POINT_FEATURE PNT_4_S1",
                               "LASER_SURFACE_POINT_FEATURE PNT_5_S1", "MOVE_ROTAB", "LASER_SURFACE_POINT_FEATURE PNT_6_S1",
-                              "EW_GROUP_END", "CONST_SET S1"}, Listing(CMDs2, first))
+                              "EW_GROUP_END", "CONST_SET S1", "SET_COMMENT"}, Listing(CMDs2, first))
                 Assert.Equal("2", CMDs2.Item("PNT_5_S1").GetText(ENUM_FIELD_TYPES.THEO_X))
                 Assert.Equal(3, CMDs2.Item(first + 4).MoveCommand.XYZ.Z)
                 Assert.Equal("90", CMDs2.Item(first + 7).GetText(ENUM_FIELD_TYPES.ANGLE_OFFSET))

@@ -201,7 +201,9 @@ Public Class HostTests
                 OpenSample()
                 MainForm.RadioButton2.Checked = True
                 ChooseProbe("CAXIS.PRB")
+                File.WriteAllText(LaserPPNameMode1, "")
                 MainForm.OpenPPLaserCommand.PerformClick()
+                Assert.True(File.Exists(LaserPPNameMode1))
                 Assert.True(CAxisPresent)
                 Assert.False(PortableConversion)
                 Assert.True(File.Exists(LaserPPNameMode2))
@@ -246,6 +248,22 @@ Public Class HostTests
                 Assert.Equal("3", PCDPP2.Commands.Item(9).GetText(PCDLRN.ENUM_FIELD_TYPES.N_HITS))
                 Assert.Contains("SET_COMMENT ** LASER PARTPROGRAM CREATED BY TACTILE >>> CMS CONVERTER,  V.1.0.0", Listing(PCDPP2.Commands))
                 Assert.DoesNotContain("OPTIONPROBE", Listing(PCDPP2.Commands))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PartialConversionLeavesTheSourceIterativeAlignmentsAsTheyWere()
+        UiThread.Run(
+            Sub()
+                Restart()
+                OpenHost("2018 R2")
+                OpenSample("UNITS=MM" & vbLf & "START_ALIGN A1" & vbLf & "MAN_DCC_MODE" & vbLf & "ITER_ALIGN A2" & vbLf &
+                           "    MEASURE_ALL_FEATURES=YES" & vbLf & "LABEL_CMD CLOUD" & vbLf & "LABEL_CMD CONV_START" & vbLf)
+                ChooseProbe("LASER.PRB")
+                MainForm.CheckBox3.Checked = True
+                MainForm.OpenPPLaserCommand.PerformClick()
+                Assert.Equal("YES", PCDPP2.Commands.Item("A2").GetText(PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES))
+                Assert.Equal("YES", PCDPP1.Commands.Item("A2").GetText(PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES))
             End Sub)
     End Sub
 End Class

@@ -54,6 +54,7 @@ Public Class StartTests
                 Assert.True(form.RadioButton1.Checked)
                 Assert.Equal(1, GlobalConversionType)
                 Assert.Equal(3, form.ComboBox3.Items.Count)
+                Assert.Equal(KeyToRead(19) & "\PluginsLocation", KeyToOpen(19))
             End Sub)
     End Sub
 

@@ -36,8 +36,8 @@ Friend Module Steps
 
     ''' <summary>
     ''' Opens a tactile program, the sample or one of the given text, from a new folder, through
-    ''' the program's file dialog: the dialog is closed as soon as it shows, and the program reads
-    ''' the name it holds.
+    ''' the program's file dialog: the dialog's Open button is clicked as soon as it shows, with the
+    ''' name the dialog was given.
     ''' </summary>
     Function OpenSample(Optional programText As String = Nothing) As String
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
@@ -49,7 +49,7 @@ Friend Module Steps
         AddHandler closer.Tick, Sub()
                                     closer.Stop()
                                     For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                        dialog.Close()
+                                        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
                                     Next
                                 End Sub
         closer.Start()

@@ -85,9 +85,8 @@ Namespace ViewModel
                 For Each curPCDVers As clsPCDVersion In InstalledPCDVersionList
                     Dim lfcurPCDVersion As String = curPCDVers.VersionFullPath
                     ' Example: "C:\Apps\Meas\2019 R2\PCDLRN.exe" gives "C:\Apps\Meas\2019 R2", and
-                    ' the last segment "2019 R2" is shown. Replace is case-sensitive, so a path
-                    ' ending in "pcdlrn.exe" keeps the file name as its last segment.
-                    Dim lfcurPCDVersion2 As String = lfcurPCDVersion.Replace("\PCDLRN.exe", "")
+                    ' the last segment "2019 R2" is shown. The file name is removed in any case.
+                    Dim lfcurPCDVersion2 As String = Replace(lfcurPCDVersion, "\PCDLRN.exe", "", Compare:=CompareMethod.Text)
                     Dim strArrLfcurPCDVersion() As String = lfcurPCDVersion2.Split("\")
                     Dim lfcurPCDVersion3 As String = strArrLfcurPCDVersion.Last
 
@@ -164,6 +163,7 @@ Namespace ViewModel
 
                     ' An empty value name reads the key's default value, which holds the class id.
                     Dim CLSID As String = lfRegKey.GetValue("")
+                    lfRegKey.Close()
                     If String.IsNullOrEmpty(CLSID) Then
                         Continue For
                     End If
@@ -174,6 +174,7 @@ Namespace ViewModel
                     If lregkey2 Is Nothing Then
                         Continue For
                     End If
+                    lregkey2.Close()
 
                     Dim lregKey3 = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\" & CLSID & "\LocalServer32", False)
                     If lregKey3 Is Nothing Then
@@ -183,6 +184,7 @@ Namespace ViewModel
                     ' The default value of LocalServer32 is the server's command line, which is
                     ' often a quoted path.
                     Dim LocalServer32 As String = lregKey3.GetValue("")
+                    lregKey3.Close()
                     If String.IsNullOrEmpty(LocalServer32) Then
                         Continue For
                     End If
@@ -192,6 +194,8 @@ Namespace ViewModel
                         ' Quotes are invalid in a path, and FileInfo would throw, ending the whole
                         ' scan through the outer Catch.
                         If LocalServer32.Contains("""") Then LocalServer32 = LocalServer32.Replace("""", "")
+                        ' Switches after the executable, such as /Automation, are not part of its path.
+                        LocalServer32 = Left(LocalServer32, LocalServer32.ToLower.IndexOf("pcdlrn.exe") + Len("pcdlrn.exe"))
 
                         Dim fiPCDLRNx64 As New FileInfo(LocalServer32)
                         If fiPCDLRNx64 Is Nothing Then Continue For
