@@ -41,17 +41,9 @@ Partial Friend Class Form1
 
             Dim LongAux As Long = 0
             Dim String1 As String = ""
-            Dim Bool1 As Boolean = False
-            Dim Pointdata1 As PCDLRN.PointData = Nothing
             Dim Bool2 As Boolean = False
-            Dim Long1 As Long = 0
             Dim String2 As String = ""
             Dim String4 As String = ""
-            Dim Double1 As Double = 0
-            Dim Double2 As Double = 0
-            Dim Double3 As Double = 0
-            Dim Double4 As Double = 0
-            Dim String5 As String = ""
             Dim Int2 As Integer
             Dim LongAux2 As Long = 0
             Dim Bool6 As Boolean = False
