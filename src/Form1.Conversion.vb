@@ -4,10 +4,10 @@ Partial Friend Class Form1
 	Private Sub StartConversionCommandHandler(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles StartConversionCommand.Click
         Const ConstMethodName As String = "StartConversionCommandHandler"
         Const SplitChar As Char = "-"c
-        Dim ScanInt1 As Integer
-        Dim ScanInt2 As Integer
-        Dim ScanInt3 As Integer
-        Dim ScanInt4 As Integer
+        Dim ScanCount As Integer
+        Dim FirstScanIndex As Integer
+        Dim BasicScanCount As Integer
+        Dim BasicScanFirstIndex As Integer
 
 
 
@@ -39,22 +39,22 @@ Partial Friend Class Form1
             '*****************************************************************************************************************
 #End Region
 
-            Dim LongAux As Long = 0
-            Dim String1 As String = ""
+            Dim FieldIndex As Long = 0
+            Dim FieldText As String = ""
             Dim Bool2 As Boolean = False
-            Dim String2 As String = ""
-            Dim String4 As String = ""
-            Dim Int2 As Integer
+            Dim SourceTipID As String = ""
+            Dim TimeText As String = ""
+            Dim PercentDone As Integer
             Dim LongAux2 As Long = 0
-            Dim Bool6 As Boolean = False
-            Dim Bool3 As Boolean = False
-            Dim Bool5 As Boolean = False
-            Dim Bool7 As Boolean = False
-            ' Bool7 comes back True when the "CLOUD" label is missing. The check runs before the
-            ' button is disabled and before the log is created, so an early exit leaves the form
-            ' ready for another attempt with the source program shown in PC-DMIS.
-            Call VerifyCloudLabel(Bool7)
-            If Bool7 = True Then
+            Dim PutTextOk As Boolean = False
+            Dim WasVisible As Boolean = False
+            Dim PartialJumpDone As Boolean = False
+            Dim CloudLabelMissing As Boolean = False
+            ' CloudLabelMissing comes back True when the "CLOUD" label is missing. The check runs
+            ' before the button is disabled and before the log is created, so an early exit leaves
+            ' the form ready for another attempt with the source program shown in PC-DMIS.
+            Call VerifyCloudLabel(CloudLabelMissing)
+            If CloudLabelMissing = True Then
                 MsgBox("I can't find the ""CLOUD"" label indicating the CLOUD position. Please add a label called ""CLOUD"" in the source partprogram before to start conversion. ", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle))
                 PCDApp.Visible = True
                 Check1.Checked = True
@@ -83,8 +83,8 @@ Partial Friend Class Form1
             Label2.Text = "Starting conversion....."
             Application.DoEvents()
             StartTime = Now
-            String4 = Format(StartTime, "dd/MMM/yyyy  HH:mm")
-            Label3.Text = "Start time: " + String4
+            TimeText = Format(StartTime, "dd/MMM/yyyy  HH:mm")
+            Label3.Text = "Start time: " + TimeText
 
             'Writing to the CONVERSION LOG FILE
             FileOpen(100, ConversionLogFileName, OpenMode.Output)
@@ -97,7 +97,7 @@ Partial Friend Class Form1
             ElseIf GlobalConversionType = 2 Then
                 PrintLine(100, "Laser Partprogram: " + LaserPPNameMode2)
             End If
-            PrintLine(100, "Conversion started on " + String4)
+            PrintLine(100, "Conversion started on " + TimeText)
             PrintLine(100, "#")
             PrintLine(100, "#")
             FileClose(100)
@@ -248,15 +248,15 @@ Partial Friend Class Form1
             For int1 = 1 To CMDs1.Count 'main conversion loop
                 Cmd1 = CMDs1.Item(int1)
                 'Here page jump in case of partial laser partprograms generations
-                If PartialConversion = True And Bool5 = False Then
+                If PartialConversion = True And PartialJumpDone = False Then
                     LabelPartialCmd = CMDs1.Item("CONV_START")
                     Do Until LabelPartialCmd.IsFlowControl And Cmd1.IsFlowControl AndAlso LabelPartialCmd.FlowControlCommand.Label = Cmd1.FlowControlCommand.Label
                         int1 += 1
                         Cmd1 = CMDs1.Item(int1)
                         ' Same percentage as the main loop, so the bar also advances while
                         ' commands are skipped.
-                        Int2 = Math.Round(int1 / TotalCommands, 2) * 100
-                        ProgressBar1.Value = Int2
+                        PercentDone = Math.Round(int1 / TotalCommands, 2) * 100
+                        ProgressBar1.Value = PercentDone
                         Application.DoEvents()
                         CurrentTime = Now
                         Label4.Text = "Elapsed time: " + Format(Date.FromOADate(CurrentTime.ToOADate - StartTime.ToOADate), "HH:mm:ss")
@@ -265,7 +265,7 @@ Partial Friend Class Form1
                     Loop
                     int1 += 1
                     Cmd1 = CMDs1.Item(int1)
-                    Bool5 = True
+                    PartialJumpDone = True
                 End If
                 If String.Equals(Cmd1.ID, "A3") AndAlso Debugger.IsAttached Then
                     Debugger.Break()
@@ -302,10 +302,10 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 0)
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SAVE_ALIGN_CAD_TO_PARTS, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.SAVE_ALIGN_CAD_TO_PARTS, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SAVE_ALIGN_CAD_TO_PARTS, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.SAVE_ALIGN_CAD_TO_PARTS, 0)
                     Case PCDLRN.OBTYPE.RECALL_ALIGN 'caso recall align
                         Application.DoEvents()
                         Call CasoRecallAlign()
@@ -313,10 +313,10 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 1)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 2)
                     Case PCDLRN.OBTYPE.ITER_ALIGN
                         Application.DoEvents()
                         Call CasoIterativeAlign()
@@ -327,11 +327,11 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        For LongAux = 1 To 2
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.AXIS, LongAux)
-                            Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.AXIS, LongAux)
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
-                            Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
+                        For FieldIndex = 1 To 2
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.AXIS, FieldIndex)
+                            PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.AXIS, FieldIndex)
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
+                            PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
                         Next
                     Case PCDLRN.OBTYPE.POINTCLOUD_ALIGN 'caso point cloud align
                         Application.DoEvents()
@@ -339,10 +339,10 @@ Partial Friend Class Form1
                     Case PCDLRN.OBTYPE.END_ALIGN
                         Application.DoEvents()
                         ' After an iterative alignment has just been created, PC-DMIS is shown
-                        ' while END_ALIGN is added. The saved visibility in Bool3 is then
+                        ' while END_ALIGN is added. The saved visibility in WasVisible is then
                         ' restored, and the flag is cleared for the next alignment.
-                        Bool3 = PCDApp.Visible
-                        If IterativeJustCreated = True And Bool3 = False Then
+                        WasVisible = PCDApp.Visible
+                        If IterativeJustCreated = True And WasVisible = False Then
                             PCDApp.Visible = True
                         End If
                         ' END_ALIGN follows the same rule but starts one pass later: it is only
@@ -351,7 +351,7 @@ Partial Friend Class Form1
                             PCDPP2.Commands.Add(Cmd1.Type, True)
                         End If
                         If IterativeJustCreated = True Then
-                            PCDApp.Visible = Bool3
+                            PCDApp.Visible = WasVisible
                         End If
                         IterativeJustCreated = False
                     Case PCDLRN.OBTYPE.SET_WORKPLANE
@@ -359,19 +359,19 @@ Partial Friend Class Form1
                         'SetWorkplaneCommand
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.WORK_PLANE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.WORK_PLANE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.WORK_PLANE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.WORK_PLANE, 0)
                     Case PCDLRN.OBTYPE.ATTACH_PROGRAM
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        For LongAux = 1 To 3
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
-                            Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
+                        For FieldIndex = 1 To 3
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
+                            PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
                             Application.DoEvents()
                         Next
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 1)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 1)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 1)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.FILE_NAME, 1)
                     Case PCDLRN.OBTYPE.CURVE_FEATURE
                         Application.DoEvents()
                         Call CasoConstructedFeatures() 'caso curve feature
@@ -402,8 +402,8 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_MOVESPEED, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.F_MOVESPEED, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_MOVESPEED, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.F_MOVESPEED, 0)
                     Case PCDLRN.OBTYPE.VIEWSET
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
@@ -413,8 +413,8 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
                     Case PCDLRN.OBTYPE.SET_ACTIVE_TIP 'SET_ACTIVE_TIP CASO
                         Application.DoEvents()
                         ' The active tip is only carried over when tools are converted and the
@@ -426,16 +426,16 @@ Partial Friend Class Form1
                             ' "T1" is put in front, with "C0" added when a C axis is present. For
                             ' example, "T2A45B90" becomes "T1A45B90C0". Replace removes these
                             ' tokens anywhere in the ID, not only at the start.
-                            String2 = Cmd1.ActiveTipCommand.TipID
-                            String2 = Replace(String2, "T1", "")
-                            String2 = Replace(String2, "T2", "")
-                            String2 = Replace(String2, "T3", "")
-                            String2 = Replace(String2, "T4", "")
-                            String2 = Replace(String2, "T5", "")
+                            SourceTipID = Cmd1.ActiveTipCommand.TipID
+                            SourceTipID = Replace(SourceTipID, "T1", "")
+                            SourceTipID = Replace(SourceTipID, "T2", "")
+                            SourceTipID = Replace(SourceTipID, "T3", "")
+                            SourceTipID = Replace(SourceTipID, "T4", "")
+                            SourceTipID = Replace(SourceTipID, "T5", "")
                             If CAxisPresent = True Then
-                                Cmd2.ActiveTipCommand.TipID = "T1" + String2 + "C0"
+                                Cmd2.ActiveTipCommand.TipID = "T1" + SourceTipID + "C0"
                             Else
-                                Cmd2.ActiveTipCommand.TipID = "T1" + String2
+                                Cmd2.ActiveTipCommand.TipID = "T1" + SourceTipID
                             End If
                         End If
                     Case PCDLRN.OBTYPE.GET_PROBE_DATA 'GET_PROBE_DATA caso
@@ -477,9 +477,9 @@ Partial Friend Class Form1
                             'label caso
                             PCDPP2.Commands.Add(Cmd1.Type, True)
                             Cmd2 = CMDs2.LastCommand
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.ID, 0)
-                            String1 = Replace(String1, " ", "_")
-                            Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.ID, 0)
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.ID, 0)
+                            FieldText = Replace(FieldText, " ", "_")
+                            PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.ID, 0)
                         End If
                     Case PCDLRN.OBTYPE.GOTO_COMMAND, PCDLRN.OBTYPE.IF_GOTO_COMMAND
                         Application.DoEvents()
@@ -494,8 +494,8 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)
                     ' ON ERROR and the commands below that only write a warning add nothing to the
                     ' destination. Each still sets WarningsFound, which chooses the closing
                     ' message.
@@ -510,14 +510,14 @@ Partial Friend Class Form1
                         Cmd2 = CMDs2.LastCommand
                         ' Index ranges are copied in pairs until the first empty start field, up
                         ' to 1000 pairs.
-                        For LongAux = 1 To 1000
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.INDEX_START, LongAux)
-                            If String1 = "" Then
+                        For FieldIndex = 1 To 1000
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.INDEX_START, FieldIndex)
+                            If FieldText = "" Then
                                 Exit For
                             Else
-                                Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.INDEX_START, LongAux)
-                                String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.INDEX_END, LongAux)
-                                Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.INDEX_END, LongAux)
+                                PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.INDEX_START, FieldIndex)
+                                FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.INDEX_END, FieldIndex)
+                                PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.INDEX_END, FieldIndex)
                             End If
                         Next
                     Case PCDLRN.OBTYPE.FILE_IO_OBJECT 'caso file io object
@@ -591,10 +591,10 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.OPERTYPE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.OPERTYPE, 0)
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.IOCHANNEL_NUMBER, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.IOCHANNEL_NUMBER, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.OPERTYPE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.OPERTYPE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.IOCHANNEL_NUMBER, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.IOCHANNEL_NUMBER, 0)
                     ' Copied through the clipboard in the same way as LEAPFROG.
                     Case PCDLRN.OBTYPE.BUNDLE_ALIGN 'Bundle align
                         PCDApp.ActivePartProgram = PCDPP1
@@ -680,35 +680,35 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
                     Case PCDLRN.OBTYPE.LOAD_FIXTURE 'load_fixture
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.FIXTURE_TYPE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.FIXTURE_TYPE, 0)
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.LOAD_TYPE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.LOAD_TYPE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.FIXTURE_TYPE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.FIXTURE_TYPE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.LOAD_TYPE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.LOAD_TYPE, 0)
                     Case PCDLRN.OBTYPE.EXTERNAL_COMMAND 'CASO EXTERNAL COMMAND
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.DISPLAY_TRACE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.DISPLAY_TRACE, 0)
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.COMMAND_STRING, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.COMMAND_STRING, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.DISPLAY_TRACE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.DISPLAY_TRACE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.COMMAND_STRING, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.COMMAND_STRING, 0)
                     Case PCDLRN.OBTYPE.ANALYSIS_VIEW
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
                         ' Reference IDs are copied until the first empty one, up to 1000.
-                        For LongAux = 1 To 1000
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
-                            If String1 = "" Then
+                        For FieldIndex = 1 To 1000
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
+                            If FieldText = "" Then
                                 Exit For
                             Else
-                                Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
+                                PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
                             End If
                         Next
                     Case PCDLRN.OBTYPE.TABLE_FORMAT
@@ -786,15 +786,15 @@ Partial Friend Class Form1
                                 Call CasoScanToGeneric()
                             End If
                         ElseIf ScanConversionType = 2 And ConvertMachineMotion = True Then
-                            Call IdentifyScanToCreate(Cmd3, ScanInt1, ScanInt2)
+                            Call IdentifyScanToCreate(Cmd3, ScanCount, FirstScanIndex)
                             Call CreateScanAsScan_Header(Cmd3)
-                            ' ScanInt1 is the number of scans to create and ScanInt2 the first
-                            ' index. For example, ScanInt2 = 4 and ScanInt1 = 3 create
+                            ' ScanCount is the number of scans to create and FirstScanIndex the first
+                            ' index. For example, FirstScanIndex = 4 and ScanCount = 3 create
                             ' ScanCommand(4), (5) and (6).
-                            For ScanIndex = ScanInt2 To ScanInt1 + ScanInt2 - 1
+                            For ScanIndex = FirstScanIndex To ScanCount + FirstScanIndex - 1
                                 Call CreateBasicScanAsScan(ScanCommand(ScanIndex))
                             Next
-                            ' ScanIndex here is the value the loop leaves, ScanInt1 + ScanInt2,
+                            ' ScanIndex here is the value the loop leaves, ScanCount + FirstScanIndex,
                             ' which is 7 in the example above.
                             If EndMeasureCommand(ScanIndex) = True Then
                                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.END_MEASURED_FEATURE, True)
@@ -837,7 +837,7 @@ Partial Friend Class Form1
                             ' its own END_MEASURED_FEATURE. Its points are then created as well.
                             If GlobalConversionType = 2 Then
                                 If Cmd1.ID <> "" Then
-                                    Call IdentifyScanToCreate(Cmd3, ScanInt3, ScanInt4)
+                                    Call IdentifyScanToCreate(Cmd3, BasicScanCount, BasicScanFirstIndex)
                                     ThisIsABasicScanAlone = True
                                     Call CreateScanAsScan_Header(Cmd3)
                                     Call CreateBasicScanAsScan(Cmd3)
@@ -881,8 +881,8 @@ Partial Friend Class Form1
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.MACHINE_TYPE, 0)
                     ' With PC-DMIS version 9 or lower, or a source with more than 7000 commands,
                     ' constructed features are rebuilt field by field. Otherwise they are copied
                     ' through the clipboard by CasoCopyPaste_1.
@@ -933,14 +933,14 @@ Partial Friend Class Form1
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
                         Cmd2.ID = Cmd1.ID
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
                     Case PCDLRN.OBTYPE.IGNOREROTAB_COMMAND
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.ONOFF_TYPE, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.ONOFF_TYPE, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.ONOFF_TYPE, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.ONOFF_TYPE, 0)
                     Case PCDLRN.OBTYPE.CALIBRATEROTAB_COMMAND 'CASO CALIBRATE ROTAB
                         Application.DoEvents()
                         InvalMemory = ""
@@ -949,13 +949,13 @@ Partial Friend Class Form1
                         ' At most five reference IDs are copied. The loop stops at the first empty
                         ' one or at one equal to the previous; InvalMemory is reset for each
                         ' command so no value carries over from an earlier one.
-                        For LongAux = 1 To 5
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
-                            If String1 = "" Or String1 = InvalMemory Then
+                        For FieldIndex = 1 To 5
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
+                            If FieldText = "" Or FieldText = InvalMemory Then
                                 Exit For
                             Else
-                                InvalMemory = String1
-                                Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
+                                InvalMemory = FieldText
+                                PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
                             End If
                         Next
                     Case PCDLRN.OBTYPE.DIMENSION_START_LOCATION, PCDLRN.OBTYPE.DIMENSION_TRUE_START_POSITION
@@ -979,23 +979,23 @@ Partial Friend Class Form1
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
                         Cmd2.ID = Cmd1.ID
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
-                        String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.ID, 0)
-                        Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.ID, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                        FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.ID, 0)
+                        PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.ID, 0)
                     Case PCDLRN.OBTYPE.SIMULTANEOUS_EVALUATION
                         Application.DoEvents()
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
                         Cmd2.ID = Cmd1.ID
                         ' Reference IDs are copied until the first empty one, up to 1000.
-                        For LongAux = 1 To 1000
+                        For FieldIndex = 1 To 1000
                             Application.DoEvents()
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
-                            If String1 = "" Then
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
+                            If FieldText = "" Then
                                 Exit For
                             End If
-                            Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.REF_ID, LongAux)
+                            PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.REF_ID, FieldIndex)
                         Next
                     Case PCDLRN.OBTYPE.INBETWEEN_TOL
                     Case PCDLRN.OBTYPE.ISO_SIZE_COMMAND
@@ -1021,15 +1021,15 @@ Partial Friend Class Form1
                         PCDPP2.Commands.Add(Cmd1.Type, True)
                         Cmd2 = CMDs2.LastCommand
                         Cmd2.ID = Cmd1.ID
-                        For LongAux = 1 To 1000
+                        For FieldIndex = 1 To 1000
                             Application.DoEvents()
-                            String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, LongAux)
-                            If String1 = "" Then
+                            FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, FieldIndex)
+                            If FieldText = "" Then
                                 Exit For
                             Else
-                                Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, LongAux)
-                                String1 = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, LongAux)
-                                Bool6 = Cmd2.PutText(String1, PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, LongAux)
+                                PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, FieldIndex)
+                                FieldText = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, FieldIndex)
+                                PutTextOk = Cmd2.PutText(FieldText, PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, FieldIndex)
                             End If
                             Application.DoEvents()
                         Next
@@ -1099,8 +1099,8 @@ Partial Friend Class Form1
                 ' The percentage is rounded to two decimals before scaling, so the bar moves in
                 ' whole percent and ends at 100 on the last command. For example, 1 of 3 gives
                 ' 0.33, which is 33.
-                Int2 = Math.Round(int1 / TotalCommands, 2) * 100
-                ProgressBar1.Value = Int2
+                PercentDone = Math.Round(int1 / TotalCommands, 2) * 100
+                ProgressBar1.Value = PercentDone
                 Application.DoEvents()
                 If Cmd1 IsNot Nothing And Cmd2 IsNot Nothing Then Label2.Text = "Converted command    " + Cmd1.ID + " Type: " + Cmd1.TypeDescription + "  >>>>  " + Cmd2.ID + " Type: " + Cmd2.TypeDescription
 
@@ -1128,7 +1128,7 @@ Partial Friend Class Form1
             Label5.Text = "Estimated remaining time: " + Format(EstimatedTime, "H:mm:ss")
             Label5.Refresh()
             Application.DoEvents()
-            String4 = Format(Now, "dd/MMM/yyyy  hh:mm")
+            TimeText = Format(Now, "dd/MMM/yyyy  hh:mm")
             FileOpen(100, ConversionLogFileName, OpenMode.Append)
             PrintLine(100, "#")
             PrintLine(100, "#")
