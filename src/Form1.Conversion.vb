@@ -55,7 +55,7 @@ Partial Friend Class Form1
             ' the form ready for another attempt with the source program shown in PC-DMIS.
             Call VerifyCloudLabel(CloudLabelMissing)
             If CloudLabelMissing = True Then
-                MsgBox("I can't find the ""CLOUD"" label indicating the CLOUD position. Please add a label called ""CLOUD"" in the source partprogram before to start conversion. ", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle))
+                MsgBox("I can't find the ""CLOUD"" label indicating the CLOUD position. Please add a label called ""CLOUD"" in the source partprogram before to start conversion. ", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                 PCDApp.Visible = True
                 Check1.Checked = True
                 PCDApp.ActivePartProgram = PCDPP1
@@ -1160,10 +1160,10 @@ Partial Friend Class Form1
                 MsgBox("End partprogram Tactile >>> Laser conversion end with NO Errors or Warnings. Tactile >>> Laser (CMS) converter will end now. ", MsgBoxStyle.Information)
             End If
             If ErrorsFound = False And WarningsFound = True Then
-                MsgBox("End partprogram Tactile >>> Laser conversion end WITH WARNINGS. Please see log file. Tactile >>> Laser (CMS) converter will end now.   ", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle))
+                MsgBox("End partprogram Tactile >>> Laser conversion end WITH WARNINGS. Please see log file. Tactile >>> Laser (CMS) converter will end now.   ", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
             End If
             If ErrorsFound = True Then
-                MsgBox("End parptorgram Tactile >>> Laser conversion end WITH ERRORS. Please see log file. Tactile >>> Laser (CMS) converter will end now.   ", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, MsgBoxStyle))
+                MsgBox("End parptorgram Tactile >>> Laser conversion end WITH ERRORS. Please see log file. Tactile >>> Laser (CMS) converter will end now.   ", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
             End If
             ' The destination program is left active and visible for inspection whatever the
             ' visibility setting was during conversion.
