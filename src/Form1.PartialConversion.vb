@@ -4,16 +4,16 @@ Partial Class Form1
     Public WithEvents OpenPPLaserCommand As System.Windows.Forms.Button
 
     Private Sub OpenPartProgram2PartialConversion(ByRef PPName As String, _
-                                                  ByRef Interfac As String, _
+                                                  ByRef MachineName As String, _
                                                   ByRef OpenError As Boolean)
-        Dim s As String = ""        'NtoN variables
-        Dim i As Integer = 0        'NtoN variables
-        Dim arr(500) As String      'NtoN variables
-        Dim cl As Integer = 0       'NtoN variables
-        Dim cl1 As Integer = 0      'NtoN variables
+        Dim FoundFileName As String = ""        'NtoN variables
+        Dim i As Integer = 0                    'NtoN variables
+        Dim SavedMeasureAll(500) As String      'NtoN variables
+        Dim SavedCount As Integer = 0           'NtoN variables
+        Dim RestoredCount As Integer = 0        'NtoN variables
         Dim cmmd As PCDLRN.Command = Nothing
-        Dim cmmd1 As PCDLRN.Command = Nothing
-        Dim ccc As Long = 0
+        Dim AddedCmd As PCDLRN.Command = Nothing
+        Dim n As Long = 0
 
         '===================================================================
         'OPENING A DUAL ARM PART PROGRAM VIS
@@ -23,11 +23,11 @@ Partial Class Form1
 
         'check if the part program is already loaded
 
-        s = Dir(PPName)
+        FoundFileName = Dir(PPName)
         ' Dir returns an empty string when no file matches, so an existing file of this name stops
         ' the whole routine with OpenError set.
-        If s <> "" Then
-            MsgBox(" The partprogram " & s & " exists. " & _
+        If FoundFileName <> "" Then
+            MsgBox(" The partprogram " & FoundFileName & " exists. " & _
                    "Please DELETE it before continue.  ", MsgBoxStyle.Exclamation)
             OpenError = True
         Else
@@ -139,22 +139,22 @@ Partial Class Form1
                 OpenError = True
             Else
                 PCD_EW1.CommandMode()
-                cl = 0
+                SavedCount = 0
                 ExpandAllCollapsedGroups(True)
                 ' Copying starts at the third source command. Each command up to and including the
                 ' CONV_START label is selected in turn, and the loop stops right after that label
                 ' has been selected.
-                For ccc = 3 To CMDs1.Count
-                    cmmd = CMDs1.Item(ccc)
+                For n = 3 To CMDs1.Count
+                    cmmd = CMDs1.Item(n)
                     CMDs1.SetCurrentCommand(cmmd)
                     ' Before copying, every ITER_ALIGN in the range has its measure-all setting
-                    ' forced to NO. The old values are saved in arr in the order met, which allows
-                    ' at most 501 entries (indices 0 to 500).
+                    ' forced to NO. The old values are saved in SavedMeasureAll in the order met,
+                    ' which allows at most 501 entries (indices 0 to 500).
                     If cmmd.Type = PCDLRN.OBTYPE.ITER_ALIGN Then
                         InVal = cmmd.GetText(PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
-                        arr(cl) = InVal
+                        SavedMeasureAll(SavedCount) = InVal
                         RetVal = cmmd.PutText("NO", PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
-                        cl = cl + 1
+                        SavedCount = SavedCount + 1
                     End If
 
                     '==================================================
@@ -174,12 +174,12 @@ Partial Class Form1
                 ' The clipboard receives whatever SelectCommand marked during the loop above.
                 PCD_EW1.CopySelectedToClipboard()
                 ' The source's ITER_ALIGN commands get their saved values back once they are copied.
-                For ccc = 3 To CMDs1.Count
-                    If cl1 = cl Then Exit For
-                    cmmd = CMDs1.Item(ccc)
+                For n = 3 To CMDs1.Count
+                    If RestoredCount = SavedCount Then Exit For
+                    cmmd = CMDs1.Item(n)
                     If cmmd.Type = PCDLRN.OBTYPE.ITER_ALIGN Then
-                        RetVal = cmmd.PutText(arr(cl1), PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
-                        cl1 = cl1 + 1
+                        RetVal = cmmd.PutText(SavedMeasureAll(RestoredCount), PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
+                        RestoredCount = RestoredCount + 1
                     End If
                 Next
                 PCDApp.ActivePartProgram = PCDPP2
@@ -188,17 +188,17 @@ Partial Class Form1
                 CMDs2.InsertionPointAfter(CMDs2.LastCommand)
                 PCD_EW2.PasteFromClipboard()
 
-                cl1 = 0
+                RestoredCount = 0
                 ' Pasted ITER_ALIGN commands get their saved measure-all values back by position:
-                ' the first one met gets arr(0), the next arr(1), and so on. This only lines up
-                ' while the pasted order matches the source order.
-                For ccc = 3 To CMDs2.Count
-                    cmmd = CMDs2.Item(ccc)
+                ' the first one met gets SavedMeasureAll(0), the next SavedMeasureAll(1), and so on.
+                ' This only lines up while the pasted order matches the source order.
+                For n = 3 To CMDs2.Count
+                    cmmd = CMDs2.Item(n)
                     If cmmd.Type = PCDLRN.OBTYPE.ITER_ALIGN Then
-                        RetVal = cmmd.PutText(arr(cl1), PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
-                        cl1 = cl1 + 1
+                        RetVal = cmmd.PutText(SavedMeasureAll(RestoredCount), PCDLRN.ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0)
+                        RestoredCount = RestoredCount + 1
                         ' The loop stops once as many values have been restored as were saved.
-                        If cl = cl1 Then Exit For
+                        If SavedCount = RestoredCount Then Exit For
                     End If
                 Next
 
@@ -208,29 +208,29 @@ Partial Class Form1
 
                 CMDs2.InsertionPointAfter(CMDs2.LastCommand)
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.GET_PROBE_DATA, True)
-                cmmd1 = PCDPP2.Commands.LastCommand
-                cmmd1.LoadProbeCommand.FileName = ProbeFileNameArm1
-                cmmd1.SetMasterArm()
+                AddedCmd = PCDPP2.Commands.LastCommand
+                AddedCmd.LoadProbeCommand.FileName = ProbeFileNameArm1
+                AddedCmd.SetMasterArm()
                 ' Pending window messages are processed between automation calls so the edit
                 ' window keeps up with the added commands.
                 Application.DoEvents()
 
                 CMDs2.InsertionPointAfter(CMDs2.LastCommand)
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_ACTIVE_TIP, True)
-                cmmd1 = PCDPP2.Commands.LastCommand
+                AddedCmd = PCDPP2.Commands.LastCommand
                 ' A C axis in any source tip ID takes priority over the portable and non-portable
                 ' tip names.
                 If CAxisPresent Then
-                    cmmd1.ActiveTipCommand.TipID = "T1A0B0C0"
+                    AddedCmd.ActiveTipCommand.TipID = "T1A0B0C0"
                 Else
                     If Not PortableConversion Then
-                        cmmd1.ActiveTipCommand.TipID = "T1A0B0"
+                        AddedCmd.ActiveTipCommand.TipID = "T1A0B0"
                     End If
                     If PortableConversion Then
-                        cmmd1.ActiveTipCommand.TipID = "TIP1"
+                        AddedCmd.ActiveTipCommand.TipID = "TIP1"
                     End If
                 End If
-                cmmd1.SetMasterArm()
+                AddedCmd.SetMasterArm()
                 Application.DoEvents()
 
                 If DualArmMode Then
@@ -238,49 +238,49 @@ Partial Class Form1
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.GET_PROBE_DATA, True)
                     ' Both reads return the same last command; the arm flag is set first and then
                     ' the probe file.
-                    cmmd1 = CMDs2.LastCommand
-                    cmmd1.SetSlaveArm()
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.LoadProbeCommand.FileName = ProbeFileNameArm2
+                    AddedCmd = CMDs2.LastCommand
+                    AddedCmd.SetSlaveArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.LoadProbeCommand.FileName = ProbeFileNameArm2
                     CMDs2.InsertionPointAfter(CMDs2.LastCommand)
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_ACTIVE_TIP, True)
-                    cmmd1 = CMDs2.LastCommand
+                    AddedCmd = CMDs2.LastCommand
                     If CAxisPresent Then
-                        cmmd1.ActiveTipCommand.TipID = "T1A0B0C0"
+                        AddedCmd.ActiveTipCommand.TipID = "T1A0B0C0"
                     Else
-                        cmmd1.ActiveTipCommand.TipID = "T1A0B0"
+                        AddedCmd.ActiveTipCommand.TipID = "T1A0B0"
                     End If
-                    cmmd1.SetSlaveArm()
+                    AddedCmd.SetSlaveArm()
                     Application.DoEvents()
                 End If
 
                 ' HERE I AM ADDING THE COMMENTS
                 '============================================================================
 
-                For ccc = 1 To 2
+                For n = 1 To 2
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                    cmmd1.CommentCommand.Comment = "**"
-                    cmmd1.SetMasterArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                    AddedCmd.CommentCommand.Comment = "**"
+                    AddedCmd.SetMasterArm()
                     Application.DoEvents()
                 Next
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                cmmd1 = PCDPP2.Commands.LastCommand
-                cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                AddedCmd = PCDPP2.Commands.LastCommand
+                AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
                 ' The version is written as Major.Minor.Build, for example 2.3.41 gives
                 ' "V.2.3.41". The separator leaves two spaces after the comma.
-                cmmd1.CommentCommand.Comment = "** LASER PARTPROGRAM CREATED BY TACTILE >>> CMS CONVERTER, " & _
+                AddedCmd.CommentCommand.Comment = "** LASER PARTPROGRAM CREATED BY TACTILE >>> CMS CONVERTER, " & _
                                                 " V." & My.Application.Info.Version.Major & "." & _
                                                 My.Application.Info.Version.Minor & "." & _
                                                 My.Application.Info.Version.Build
-                cmmd1.SetMasterArm()
+                AddedCmd.SetMasterArm()
                 Application.DoEvents()
                 PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                cmmd1 = PCDPP2.Commands.LastCommand
-                cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                cmmd1.CommentCommand.Comment = "** Conversion mode type = " & GlobalConversionType
-                cmmd1.SetMasterArm()
+                AddedCmd = PCDPP2.Commands.LastCommand
+                AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                AddedCmd.CommentCommand.Comment = "** Conversion mode type = " & GlobalConversionType
+                AddedCmd.SetMasterArm()
                 Application.DoEvents()
                 ' Extra header comments are added only for conversion types 1 and 2; any other
                 ' type gets only the type line.
@@ -289,12 +289,12 @@ Partial Class Form1
                 ElseIf GlobalConversionType = 2 Then
                     GlobalConversionType2_Comments()
                 End If
-                For ccc = 1 To 2
+                For n = 1 To 2
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                    cmmd1.CommentCommand.Comment = "**"
-                    cmmd1.SetMasterArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                    AddedCmd.CommentCommand.Comment = "**"
+                    AddedCmd.SetMasterArm()
                     Application.DoEvents()
                 Next
 
@@ -304,19 +304,19 @@ Partial Class Form1
                 '===========================================================
                 If Not PartialConversion Then
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.OPTIONPROBE, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    RetVal = cmmd1.PutText("150", PCDLRN.ENUM_FIELD_TYPES.SCAN_ACCELERATION, 0)
-                    If DualArmMode Then cmmd1.SetBothArms()
-                    cmmd1.ReDraw()
-                    cmmd1 = Nothing
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    RetVal = AddedCmd.PutText("150", PCDLRN.ENUM_FIELD_TYPES.SCAN_ACCELERATION, 0)
+                    If DualArmMode Then AddedCmd.SetBothArms()
+                    AddedCmd.ReDraw()
+                    AddedCmd = Nothing
                 End If
 
-                For ccc = 1 To 2
+                For n = 1 To 2
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                    cmmd1.CommentCommand.Comment = "**"
-                    cmmd1.SetMasterArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                    AddedCmd.CommentCommand.Comment = "**"
+                    AddedCmd.SetMasterArm()
                     Application.DoEvents()
                 Next
 
@@ -325,11 +325,11 @@ Partial Class Form1
                 '===========================================================
                 If Not PortableConversion Then
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SCAN_SPEED, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    RetVal = cmmd1.PutText("5", PCDLRN.ENUM_FIELD_TYPES.F_SCANSPEED, 0)  'As of 8818 - Inch = 0.07 
-                    If DualArmMode Then cmmd1.SetBothArms()
-                    cmmd1.ReDraw()
-                    cmmd1 = Nothing
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    RetVal = AddedCmd.PutText("5", PCDLRN.ENUM_FIELD_TYPES.F_SCANSPEED, 0)  'As of 8818 - Inch = 0.07 
+                    If DualArmMode Then AddedCmd.SetBothArms()
+                    AddedCmd.ReDraw()
+                    AddedCmd = Nothing
                 End If
 
                 ' HERE I AM ADDING THE FLY MODE BLENDING , HE WANTS THIS, FIX
@@ -337,24 +337,24 @@ Partial Class Form1
                 '===========================================================
                 If Not PortableConversion Then
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.FLY_MODE, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    RetVal = cmmd1.PutText("15", PCDLRN.ENUM_FIELD_TYPES.RADIUS_TYPE, 0)
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    RetVal = AddedCmd.PutText("15", PCDLRN.ENUM_FIELD_TYPES.RADIUS_TYPE, 0)
                     ' The mode keyword must match the language of the measuring software. For
                     ' languages other than EN or ES the mode is left as it is, while the radius of
                     ' 15 is still set.
-                    If strPCDMISLanguage = "EN" Then RetVal = cmmd1.PutText("ON", PCDLRN.ENUM_FIELD_TYPES.FLY_MODE_TYPE, 0)
-                    If strPCDMISLanguage = "ES" Then RetVal = cmmd1.PutText("ACT", PCDLRN.ENUM_FIELD_TYPES.FLY_MODE_TYPE, 0)
-                    If DualArmMode Then cmmd1.SetBothArms()
-                    cmmd1.ReDraw()
+                    If strPCDMISLanguage = "EN" Then RetVal = AddedCmd.PutText("ON", PCDLRN.ENUM_FIELD_TYPES.FLY_MODE_TYPE, 0)
+                    If strPCDMISLanguage = "ES" Then RetVal = AddedCmd.PutText("ACT", PCDLRN.ENUM_FIELD_TYPES.FLY_MODE_TYPE, 0)
+                    If DualArmMode Then AddedCmd.SetBothArms()
+                    AddedCmd.ReDraw()
                     Cmd2 = Nothing
                 End If
 
-                For ccc = 1 To 2
+                For n = 1 To 2
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                    cmmd1.CommentCommand.Comment = "**"
-                    cmmd1.SetMasterArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                    AddedCmd.CommentCommand.Comment = "**"
+                    AddedCmd.SetMasterArm()
                     Application.DoEvents()
                 Next
 
@@ -365,22 +365,22 @@ Partial Class Form1
                 '==========================================================
                 '==========================================================
                 '==========================================================
-                For ccc = 1 To 5
+                For n = 1 To 5
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.ONERROR, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
+                    AddedCmd = PCDPP2.Commands.LastCommand
                     ' As with fly mode, only ES and EN get a mode keyword here.
-                    If strPCDMISLanguage = "ES" Then RetVal = cmmd1.PutText("SALTAR", PCDLRN.ENUM_FIELD_TYPES.ERROR_MODE, 0)
-                    If strPCDMISLanguage = "EN" Then RetVal = cmmd1.PutText("SKIP", PCDLRN.ENUM_FIELD_TYPES.ERROR_MODE, 0)
-                    If DualArmMode Then cmmd1.SetBothArms()
+                    If strPCDMISLanguage = "ES" Then RetVal = AddedCmd.PutText("SALTAR", PCDLRN.ENUM_FIELD_TYPES.ERROR_MODE, 0)
+                    If strPCDMISLanguage = "EN" Then RetVal = AddedCmd.PutText("SKIP", PCDLRN.ENUM_FIELD_TYPES.ERROR_MODE, 0)
+                    If DualArmMode Then AddedCmd.SetBothArms()
                     Application.DoEvents()
                 Next
 
-                For ccc = 1 To 2
+                For n = 1 To 2
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                    cmmd1.CommentCommand.Comment = "**"
-                    cmmd1.SetMasterArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                    AddedCmd.CommentCommand.Comment = "**"
+                    AddedCmd.SetMasterArm()
                     Application.DoEvents()
                 Next
 
@@ -389,26 +389,26 @@ Partial Class Form1
                 '==========================================================
                 If DualArmMode Then
                     ' Five MOVE_SYNC commands are added, each applying to both arms.
-                    For ccc = 1 To 5
+                    For n = 1 To 5
                         PCDPP2.Commands.Add(PCDLRN.OBTYPE.MOVE_SYNC, True)
-                        cmmd1 = PCDPP2.Commands.LastCommand
-                        If DualArmMode Then cmmd1.SetBothArms()
+                        AddedCmd = PCDPP2.Commands.LastCommand
+                        If DualArmMode Then AddedCmd.SetBothArms()
                     Next
                 End If
 
-                For ccc = 1 To 2
+                For n = 1 To 2
                     PCDPP2.Commands.Add(PCDLRN.OBTYPE.SET_COMMENT, True)
-                    cmmd1 = PCDPP2.Commands.LastCommand
-                    cmmd1.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                    cmmd1.CommentCommand.Comment = "**"
-                    cmmd1.SetMasterArm()
+                    AddedCmd = PCDPP2.Commands.LastCommand
+                    AddedCmd.CommentCommand.CommentType = PCDLRN.ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
+                    AddedCmd.CommentCommand.Comment = "**"
+                    AddedCmd.SetMasterArm()
                     Application.DoEvents()
-                    cmmd1.ReDraw()
+                    AddedCmd.ReDraw()
                 Next
 
                 Cmd2 = Nothing
                 cmmd = Nothing
-                cmmd1 = Nothing
+                AddedCmd = Nothing
 
                 ' Timer4 is started only when ScanConversionType is -1.
                 If ScanConversionType = -1 Then Timer4.Enabled = True
