@@ -3,7 +3,6 @@ Option Explicit On
 Imports System.Threading
 Imports Microsoft.VisualBasic.ApplicationServices
 Imports PCDLRN
-Imports PcdCmd
 Imports System.IO.Directory
 Imports LaserConverter.ViewModel
 
