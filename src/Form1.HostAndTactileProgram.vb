@@ -60,8 +60,6 @@ Partial Friend Class Form1
 			Trace.WriteLine("GetPCDMISProbefilesPath - Entry")
 
 			Dim success As Boolean = False
-			Dim ButtName As String = ""
-			Dim Ditah As String = ""
 			Dim number1 As String = ""
 
 			Dim sh As Object = New PcdmisSettings.SettingsHandler(strPCDMISVersion)

@@ -116,9 +116,6 @@ Partial Friend Class Form1
 	Private Sub Form1_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Try
 
-			Dim PcdVersion As String = ""
-			Dim RadioNumber As Long = 0
-			Dim LabelLeft As Long = 0
 
 			ComboBox1.Enabled = False
 			ComboBox2.Enabled = False
@@ -814,7 +811,6 @@ Partial Friend Class Form1
         Try
             Dim list = TryCast(sender, ComboBox)
             If list IsNot Nothing Then
-                Dim selected = list.Text
                 ' Every change in the version list is written to the settings at once.
                 AppWindowView.SettingsView.SelectedPCDVersion = list.Text
             End If
