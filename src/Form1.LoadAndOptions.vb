@@ -273,12 +273,10 @@ Partial Friend Class Form1
     End Sub
 
 	Private Sub TextBox1_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.Leave
-		Dim dummy As Single = 0
 		' Val reads only the leading number, always with a dot as decimal separator, and returns 0
 		' for empty or non-numeric text. So "2,5" becomes 2 and "abc" becomes 0. CSng then rounds
 		' to single precision.
-		dummy = CSng(Val(TextBox1.Text))
-		TextBox1.Text = CStr(dummy)
+		TextBox1.Text = CStr(CSng(Val(TextBox1.Text)))
 
 		' Zero, empty or non-numeric input falls back to this box's default, while negative values
 		' pass through. The other Leave handlers follow the same pattern with their own fallback.
@@ -291,9 +289,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub TextBox2_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox2.Text))
-		TextBox2.Text = CStr(dummy)
+		TextBox2.Text = CStr(CSng(Val(TextBox2.Text)))
 
 		If Val(TextBox2.Text) = 0 Then
 			TextBox2.Text = "3"
@@ -304,9 +300,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox3_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox3.Text))
-		TextBox3.Text = CStr(dummy)
+		TextBox3.Text = CStr(CSng(Val(TextBox3.Text)))
 
 		If Val(TextBox3.Text) = 0 Then
 			TextBox3.Text = "2.5"
@@ -318,9 +312,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox4_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox4.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox4.Text))
-		TextBox4.Text = CStr(dummy)
+		TextBox4.Text = CStr(CSng(Val(TextBox4.Text)))
 
 		If Val(TextBox4.Text) = 0 Then
 			TextBox4.Text = "1.5"
@@ -331,9 +323,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox10_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox10.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox10.Text))
-		TextBox10.Text = CStr(dummy)
+		TextBox10.Text = CStr(CSng(Val(TextBox10.Text)))
 
 		If Val(TextBox10.Text) = 0 Then
 			TextBox10.Text = "3.5"
@@ -344,9 +334,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox9_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox9.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox9.Text))
-		TextBox9.Text = CStr(dummy)
+		TextBox9.Text = CStr(CSng(Val(TextBox9.Text)))
 
 		If Val(TextBox9.Text) = 0 Then
 			TextBox9.Text = "2"
@@ -358,9 +346,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox6_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox6.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox6.Text))
-		TextBox6.Text = CStr(dummy)
+		TextBox6.Text = CStr(CSng(Val(TextBox6.Text)))
 
 		If Val(TextBox6.Text) = 0 Then
 			TextBox6.Text = "2.5"
@@ -372,9 +358,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox5_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox5.Text))
-		TextBox5.Text = CStr(dummy)
+		TextBox5.Text = CStr(CSng(Val(TextBox5.Text)))
 
 		If Val(TextBox5.Text) = 0 Then
 			TextBox5.Text = "3"
@@ -386,9 +370,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox12_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox12.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox12.Text))
-		TextBox12.Text = CStr(dummy)
+		TextBox12.Text = CStr(CSng(Val(TextBox12.Text)))
 
 		If Val(TextBox12.Text) = 0 Then
 			TextBox12.Text = "1.8"
@@ -399,9 +381,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox11_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox11.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox11.Text))
-		TextBox11.Text = CStr(dummy)
+		TextBox11.Text = CStr(CSng(Val(TextBox11.Text)))
 
 		If Val(TextBox11.Text) = 0 Then
 			TextBox11.Text = "2.3"
@@ -412,9 +392,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox8_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox8.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox8.Text))
-		TextBox8.Text = CStr(dummy)
+		TextBox8.Text = CStr(CSng(Val(TextBox8.Text)))
 
 		If Val(TextBox8.Text) = 0 Then
 			TextBox8.Text = "10"
@@ -426,9 +404,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox7_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox7.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox7.Text))
-		TextBox7.Text = CStr(dummy)
+		TextBox7.Text = CStr(CSng(Val(TextBox7.Text)))
 
 		If Val(TextBox7.Text) = 0 Then
 			TextBox7.Text = "10"
@@ -440,9 +416,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox14_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox14.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox14.Text))
-		TextBox14.Text = CStr(dummy)
+		TextBox14.Text = CStr(CSng(Val(TextBox14.Text)))
 
 		' Leaving either 3D clip plane box reruns the internal/external check, so an external
 		' value not above the internal one is raised to internal + 0.5.
@@ -456,9 +430,7 @@ Partial Friend Class Form1
 	End Sub
 
 	Private Sub textbox13_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox13.Leave
-		Dim dummy As Single = 0
-		dummy = CSng(Val(TextBox13.Text))
-		TextBox13.Text = CStr(dummy)
+		TextBox13.Text = CStr(CSng(Val(TextBox13.Text)))
 
 		If Val(TextBox13.Text) = 0 Then
 			TextBox13.Text = "9"
