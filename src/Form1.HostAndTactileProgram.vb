@@ -60,7 +60,7 @@ Partial Friend Class Form1
 			Trace.WriteLine("GetPCDMISProbefilesPath - Entry")
 
 			Dim success As Boolean = False
-			Dim number1 As String = ""
+			Dim searchOrder As String = ""
 
 			Dim sh As Object = New PcdmisSettings.SettingsHandler(strPCDMISVersion)
 			Dim ActualSetting As Object = "Option"
@@ -73,7 +73,7 @@ Partial Friend Class Form1
 			End If
 
 			' A missing SearchOrder setting also aborts, even when the probe path was read.
-			success = sh.GetValue(1, ActualSetting, "SearchOrder", number1)
+			success = sh.GetValue(1, ActualSetting, "SearchOrder", searchOrder)
 
 			If Not success Then
 				Throw New Exception(String.Format("{0} - {1}", "SearchOrder", "Error"))
@@ -97,7 +97,7 @@ Partial Friend Class Form1
 			Trace.WriteLine("GetPCDMISProbeFilesNames - Entry")
 
 			Dim inums As Integer = 0
-			Dim lpos1 As Integer = 0
+			Dim lastBackslash As Integer = 0
 			Dim FileName As String = ""
 			Dim Files As Object
 
@@ -108,8 +108,8 @@ Partial Friend Class Form1
 			For Each fileFound As String In Files
 				inums = inums + 1
 				' Strips the folder, for example "D:\Probes\TIP1.PRB" gives "TIP1.PRB".
-				lpos1 = InStrRev(fileFound, "\", Len(fileFound))
-				FileName = Microsoft.VisualBasic.Right(fileFound, Len(fileFound) - lpos1)
+				lastBackslash = InStrRev(fileFound, "\", Len(fileFound))
+				FileName = Microsoft.VisualBasic.Right(fileFound, Len(fileFound) - lastBackslash)
 				strProbeFileName(inums) = FileName
 				ComboBox1.Items.Add(strProbeFileName(inums))
 				ComboBox2.Items.Add(strProbeFileName(inums))
@@ -130,16 +130,16 @@ Partial Friend Class Form1
 
 			Dim ErrorOpening As Boolean = False
 			Dim PCDMISRunning As Boolean = False
-			Dim Procp As Process = Nothing
+			Dim PCDProcess As Process = Nothing
 
-			CheckPCDMISRunning(PCDMISRunning, Procp)
+			CheckPCDMISRunning(PCDMISRunning, PCDProcess)
 
 			' Only the first PCDLRN process found is checked. If it has no main window title it is
 			' killed and no longer counts as running.
-			If Not Procp Is Nothing Then
-				If Procp.MainWindowTitle = "" Then
-					Procp.Kill()
-					Procp = Nothing
+			If Not PCDProcess Is Nothing Then
+				If PCDProcess.MainWindowTitle = "" Then
+					PCDProcess.Kill()
+					PCDProcess = Nothing
 					PCDMISRunning = False
 				End If
 			End If
@@ -151,7 +151,7 @@ Partial Friend Class Form1
 
 			Trace.WriteLine("Command_OpenPCDMIS - PCDMISRunning : " & CStr(PCDMISRunning))
 
-			Procp = Nothing
+			PCDProcess = Nothing
 
 			Me.Cursor = Cursors.AppStarting
 			Create_Object(ErrorOpening)
@@ -217,7 +217,7 @@ Partial Friend Class Form1
 
 			Dim Found As Boolean = False
 			Dim PCDVersion As String = ""
-			Dim i As Integer = 0
+			Dim answer As Integer = 0
 
 			ErrorOpening = False
 			Dim VersionNum As Double = 0
@@ -261,8 +261,8 @@ Partial Friend Class Form1
 			' Repeats until no part program is open. Cancel drops the instance and reports an
 			' error to the caller.
 			Do While Found
-				i = MsgBox("There can't be a program opened in PC●DMIS to start conversion." & vbCrLf & "Please close all open programs NOW, before clicking OK in this dialog.     ", vbOKCancel + vbCritical)
-				If i = vbCancel Then
+				answer = MsgBox("There can't be a program opened in PC●DMIS to start conversion." & vbCrLf & "Please close all open programs NOW, before clicking OK in this dialog.     ", vbOKCancel + vbCritical)
+				If answer = vbCancel Then
 					PCDApp = Nothing
 					ErrorOpening = True
 					Exit Sub
@@ -298,20 +298,20 @@ Partial Friend Class Form1
 		End If
 	End Sub
 
-	Private Sub OpenPartProgram1(ByRef PPName As String, ByRef Interfac As String, ByRef ErrorOpening As Boolean)
+	Private Sub OpenPartProgram1(ByRef PPName As String, ByRef MachineName As String, ByRef ErrorOpening As Boolean)
 		Dim Found As Boolean = False
-		Dim i As Integer = 0
+		Dim answer As Integer = 0
 		VerifyOpenedPartProgram(Found)
 		' The dialog result is not checked. The loop only ends once no part program is open.
 		Do While Found
-			i = MsgBox("There can't be part programs opened in PC●DMIS to start conversion process. Please close all open programs NOW, before clicking OK in this dialog.", vbOKCancel + vbCritical + vbQuestion)
+			answer = MsgBox("There can't be part programs opened in PC●DMIS to start conversion process. Please close all open programs NOW, before clicking OK in this dialog.", vbOKCancel + vbCritical + vbQuestion)
 			Found = False
 			VerifyOpenedPartProgram(Found)
 		Loop
 
 		PCDPPs = PCDApp.PartPrograms
-		' The parentheses pass copies, so Open cannot change PPName or Interfac.
-		PCDPPs.Open((PPName), (Interfac))
+		' The parentheses pass copies, so Open cannot change PPName or MachineName.
+		PCDPPs.Open((PPName), (MachineName))
 		PCDPP1 = PCDApp.ActivePartProgram
 
 		If PCDPP1 Is Nothing Then

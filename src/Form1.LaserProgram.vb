@@ -11,7 +11,7 @@ Partial Friend Class Form1
     Public WithEvents Text2 As System.Windows.Forms.TextBox
     Public WithEvents Text1 As System.Windows.Forms.TextBox
 
-    Private Sub OpenPartProgram2FullConversion(ByRef PPName As String, ByRef Interfac As String, ByRef OpenError As Boolean)
+    Private Sub OpenPartProgram2FullConversion(ByRef PPName As String, ByRef MachineName As String, ByRef OpenError As Boolean)
         Dim ExisteixPP As String
         Dim n As Integer
         Dim i As Long

@@ -748,13 +748,13 @@ Partial Friend Class Form1
                 ' Me.Controls holds only top-level controls. Controls inside a container are
                 ' disabled through their container.
                 For Each item As Control In Me.Controls
-                    Dim o As Type = item.[GetType]()
-                    If String.Equals(o.Name, NameOf(MenuStrip)) AndAlso Diagnostics.Debugger.IsAttached Then
+                    Dim controlType As Type = item.[GetType]()
+                    If String.Equals(controlType.Name, NameOf(MenuStrip)) AndAlso Diagnostics.Debugger.IsAttached Then
                         Diagnostics.Debugger.Break()
                     End If
 
 #Disable Warning BC42016
-                    Select Case (o.Name)
+                    Select Case (controlType.Name)
 #Enable Warning BC42016
                         Case NameOf(MenuStrip)
                             If Diagnostics.Debugger.IsAttached Then Diagnostics.Debugger.Break()
