@@ -7,19 +7,7 @@ Partial Module Procedures
 
   Public PCDMIS_Version(100) As PCDMIS_Version_EX
 
-  Public Property _sPCDMISVersion As String = String.Empty
-
-  ''' <summary>
-  ''' The wrapper and the public _sPCDMISVersion read and write the same value.
-  ''' </summary>
-  Public Property strPCDMISVersion() As String
-    Get
-      strPCDMISVersion = _sPCDMISVersion
-    End Get
-    Set(ByVal Value As String)
-      _sPCDMISVersion = Value
-    End Set
-  End Property
+  Public Property strPCDMISVersion As String = String.Empty
   Public strPCDMISLanguage As String = ""
   Public ct1 As Long
 
