@@ -206,8 +206,6 @@ Partial Module Procedures
   ''' </summary>
   Public Sub DefineKeys()
 
-    Dim Counter1 As Long = 0
-    Dim Counter2 As Long = 0
 
     ' Wow6432Node is the 32-bit registry view on 64-bit Windows. Both the 32-bit and 64-bit plugin
     ' keys are looked up under it here.
