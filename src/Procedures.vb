@@ -290,7 +290,7 @@ Partial Module Procedures
   Public Sub SearchAllThePartprogramForScans()
 
     Dim Counter As Integer = 0
-    Dim Counter2 As Integer = 0
+    Dim ProgressPercent As Integer = 0
 
 
     CMDs1 = PCDPP1.Commands
@@ -345,8 +345,8 @@ Partial Module Procedures
 
       ' This is the percentage of commands visited, rounded to two decimals before scaling. For
       ' example, 37 of 150 gives 0.2467, then 0.25, then 25.
-      Counter2 = Math.Round(Math.Round((Counter / TotalCommands), 2) * 100)
-      Form1.ProgressBar1.Value = CInt(Counter2)
+      ProgressPercent = Math.Round(Math.Round((Counter / TotalCommands), 2) * 100)
+      Form1.ProgressBar1.Value = CInt(ProgressPercent)
       Form1.ProgressBar1.Refresh()
 
     Next
