@@ -346,7 +346,7 @@ Partial Module Procedures
       ' This is the percentage of commands visited, rounded to two decimals before scaling. For
       ' example, 37 of 150 gives 0.2467, then 0.25, then 25.
       ProgressPercent = Math.Round(Math.Round((Counter / TotalCommands), 2) * 100)
-      Form1.ProgressBar1.Value = CInt(ProgressPercent)
+      Form1.ProgressBar1.Value = ProgressPercent
       Form1.ProgressBar1.Refresh()
 
     Next
