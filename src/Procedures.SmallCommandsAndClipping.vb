@@ -222,9 +222,9 @@ Partial Module Procedures
         Dim HitEnd_Z As Double = 0
         Dim TheoLength As Double = 0
         Dim MidHeight As Double = 0
-        Dim VectorPC2_X As Double = 0
-        Dim VectorPC2_Y As Double = 0
-        Dim VectorPC2_Z As Double = 0
+        Dim Vector_X As Double = 0
+        Dim Vector_Y As Double = 0
+        Dim Vector_Z As Double = 0
 
         Dim Dist_OrigenInit_HitInit As Double = 0
         Dim Dist_OrigenInit_HitEnd As Double = 0
@@ -232,18 +232,18 @@ Partial Module Procedures
         Dim PtHitInit As PCDLRN.PointData = Nothing, PtHitEnd As PCDLRN.PointData = Nothing
 
         InputCmd.FeatureCommand.GetPoint(PCDLRN.FPOINT_TYPES.FPOINT_CENTROID, PCDLRN.FDATA_DATASET.FDATA_THEO, CenterX, CenterY, CenterZ)
-        InputCmd.FeatureCommand.GetPoint(PCDLRN.FPOINT_TYPES.FPOINT_VECTOR, PCDLRN.FDATA_DATASET.FDATA_THEO, VectorPC2_X, VectorPC2_Y, VectorPC2_Z)
+        InputCmd.FeatureCommand.GetPoint(PCDLRN.FPOINT_TYPES.FPOINT_VECTOR, PCDLRN.FDATA_DATASET.FDATA_THEO, Vector_X, Vector_Y, Vector_Z)
         TheoLength = InputCmd.FeatureCommand.TheoLength
         MidHeight = TheoLength / 2
 
         ' The ends lie exactly TheoLength/2 from the centroid only when the vector has unit
         ' length.
-        NewX1 = CenterX + VectorPC2_X * MidHeight
-        NewY1 = CenterY + VectorPC2_Y * MidHeight
-        NewZ1 = CenterZ + VectorPC2_Z * MidHeight
-        NewX2 = CenterX - VectorPC2_X * MidHeight
-        NewY2 = CenterY - VectorPC2_Y * MidHeight
-        NewZ2 = CenterZ - VectorPC2_Z * MidHeight
+        NewX1 = CenterX + Vector_X * MidHeight
+        NewY1 = CenterY + Vector_Y * MidHeight
+        NewZ1 = CenterZ + Vector_Z * MidHeight
+        NewX2 = CenterX - Vector_X * MidHeight
+        NewY2 = CenterY - Vector_Y * MidHeight
+        NewZ2 = CenterZ - Vector_Z * MidHeight
 
         ' Hits are read as theoretical values in part coordinates of the parent program's current
         ' alignment, so the ends and the hits must share that frame.
