@@ -277,7 +277,7 @@ Partial Module Procedures
     ''' and cones.
     ''' </summary>
     Public Sub ParametersClippingNotAutoCylCone()
-        Dim DiamOuter As Double = 0
+        Dim VCFromLength As Double = 0
         If Cmd1.Type = PCDLRN.OBTYPE.MEASURED_CYLINDER Or Cmd1.Type = PCDLRN.OBTYPE.MEASURED_CONE Then
             If MeasCylAdapt = True Then
                 Dim NewX1 As Double = 0
@@ -313,9 +313,9 @@ Partial Module Procedures
 
         ' A TheoLength of 20 gives 20 * 0.9 / 2 = 9.0. When this equals VCCylinder, VCCylinder is
         ' written, which is the same number.
-        DiamOuter = Round(Cmd1.FeatureCommand.TheoLength * 0.9 / 2, 1)
-        If DiamOuter > VCCylinder Then
-            RetVal = Cmd2.PutText(CStr(DiamOuter), ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
+        VCFromLength = Round(Cmd1.FeatureCommand.TheoLength * 0.9 / 2, 1)
+        If VCFromLength > VCCylinder Then
+            RetVal = Cmd2.PutText(CStr(VCFromLength), ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
         Else
             RetVal = Cmd2.PutText(CStr(VCCylinder), ENUM_FIELD_TYPES.VERTICAL_CLIPPING, 0)
         End If
