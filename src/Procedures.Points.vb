@@ -4,7 +4,6 @@ Imports System.Windows.Forms
 Imports PcdLrn
 Imports System.Drawing
 Imports System.Math
-Imports Settings
 Imports System.Security.Cryptography
 Imports System.Linq
 Imports System.Reflection
