@@ -252,7 +252,7 @@ DoAnotherScan:  '(13/01/2024)
     ''' </summary>
     Public Sub CasoTipAngleInsideAScan(ByRef InsertionPointAfterMove As Command)
 
-        Dim CMDs3 As Command
+        Dim NewTipCmd As Command
         Dim IDofNewTip As String = ""
 
         ' With no tip ID nothing is added, and insertion stays at the current command.
@@ -262,7 +262,7 @@ DoAnotherScan:  '(13/01/2024)
 
             'Crea un comando nuevo del mismo tipo que el del objeto actual
             CMDs2.Add(Cmd1.Type, True)
-            CMDs3 = CMDs2.CurrentCommand
+            NewTipCmd = CMDs2.CurrentCommand
             System.Windows.Forms.Application.DoEvents()
 
             'Cambio del Tip
@@ -276,13 +276,13 @@ DoAnotherScan:  '(13/01/2024)
             IDofNewTip = Replace(IDofNewTip, "T5", "")
 
             If CAxisPresent = True Then
-                CMDs3.ActiveTipCommand.TipID = "T1" & IDofNewTip & "C0"
+                NewTipCmd.ActiveTipCommand.TipID = "T1" & IDofNewTip & "C0"
             Else
-                CMDs3.ActiveTipCommand.TipID = "T1" & IDofNewTip
+                NewTipCmd.ActiveTipCommand.TipID = "T1" & IDofNewTip
             End If
 
-            InsertionPointAfterMove = CMDs3
-            CMDs3 = Nothing
+            InsertionPointAfterMove = NewTipCmd
+            NewTipCmd = Nothing
         End If
 
     End Sub
