@@ -8,11 +8,11 @@ Partial Module Procedures
     ''' </summary>
     Public Sub CasoConstructedFeatures()
 
-        ' Holds the first reference ID read. Together with uptolastcmd it forms one of the two
+        ' Holds the first reference ID read. Together with SecondRefID it forms one of the two
         ' stop conditions of the reference loop.
-        Dim uptofirstcmd As String = ""
+        Dim FirstRefID As String = ""
         ' Holds the second reference ID read. It stays empty until a first ID has been recorded.
-        Dim uptolastcmd As String = ""
+        Dim SecondRefID As String = ""
         ' Lets the form process pending messages during the long run of automation calls. Later
         ' DoEvents calls in both procedures serve the same purpose.
         System.Windows.Forms.Application.DoEvents()
@@ -44,11 +44,11 @@ Partial Module Procedures
             ' Copying stops at the first empty reference. It also stops when an ID matches both
             ' recorded IDs. For example, references A, A, A stop at the third A, which is not
             ' copied.
-            If (InVal = "") Or ((uptofirstcmd = InVal) And (uptolastcmd = InVal)) Then Exit For
+            If (InVal = "") Or ((FirstRefID = InVal) And (SecondRefID = InVal)) Then Exit For
             ' This must run before the next line. Otherwise, on the first pass the first ID would
             ' also be recorded as the second ID.
-            If (uptolastcmd = "") And (uptofirstcmd <> "") Then uptolastcmd = InVal
-            If uptofirstcmd = "" Then uptofirstcmd = InVal
+            If (SecondRefID = "") And (FirstRefID <> "") Then SecondRefID = InVal
+            If FirstRefID = "" Then FirstRefID = InVal
             RetVal = Cmd2.PutText(InVal, ENUM_FIELD_TYPES.REF_ID, ct1)
         Next
 
