@@ -49,10 +49,9 @@ Partial Module Procedures
 
         'Calculem el valor de "thickness"
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
-        Dim mythickness As String = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
         ' The check is an exact text match, so "0.0" or an empty string takes the copy branch
         ' instead.
-        If mythickness = "0" Then
+        If Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0) = "0" Then
             ' Only the "ES" and "EN" language codes write a thickness type. With any other code,
             ' only the zero value is written.
             If strPCDMISLanguage = "ES" Then RetVal = Cmd2.PutText("ESPESOR_NING", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
@@ -200,8 +199,6 @@ Partial Module Procedures
     ''' </summary>
     Public Sub CasoEdgePoints() 'IN: CMD TO BE CONVERTED
         'This subroutine converts Edge feature into Laser Edge Point feature
-        Dim mythickness As String = ""
-        Dim mythicknessEdge As String = ""
         System.Windows.Forms.Application.DoEvents()
         CMDs2.Add(OBTYPE.LASER_EDGE_POINT_FEATURE, True)
         Cmd2 = CMDs2.LastCommand
@@ -211,8 +208,7 @@ Partial Module Procedures
         System.Windows.Forms.Application.DoEvents()
 
         'Calculem el valor de "thickness"
-        mythickness = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
-        If mythickness = "0" Then
+        If Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0) = "0" Then
             If strPCDMISLanguage = "ES" Then RetVal = Cmd2.PutText("ESPESOR_NING", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
             If strPCDMISLanguage = "EN" Then RetVal = Cmd2.PutText("THICKNESS_NONE", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
             Cmd2.PutText("0", PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
@@ -224,8 +220,7 @@ Partial Module Procedures
         End If
         ' Edge thickness is handled separately from surface thickness, and the same exact "0" text
         ' test applies to each.
-        mythicknessEdge = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS_EDGE, 0)
-        If mythicknessEdge = "0" Then
+        If Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS_EDGE, 0) = "0" Then
             If strPCDMISLanguage = "ES" Then RetVal = Cmd2.PutText("ESPESOR_NING", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE_EDGE, 0)
             If strPCDMISLanguage = "EN" Then RetVal = Cmd2.PutText("THICKNESS_NONE", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE_EDGE, 0)
             Cmd2.PutText("0", PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS_EDGE, 0)

@@ -138,8 +138,6 @@ Partial Module Procedures
     ''' </summary>
     Sub CasoRoundFeatures()
 
-        Dim StrValCheck As String = ""
-
         'Add the comment to the point feature about the converstion.  Do not do it for ELLIPSE features since they are handled differently
         If Cmd1.Type = PCDLRN.OBTYPE.CONTACT_ELLIPSE_FEATURE Then
             Application.DoEvents()
@@ -176,10 +174,9 @@ Partial Module Procedures
         Cmd2.FeatureCommand.AutoPH9 = False
 
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
-        StrValCheck = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
         ' Only the exact text "0" selects no thickness. Any other text, including other spellings
         ' of zero, takes the copy branch.
-        If StrValCheck = "0" Then
+        If Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0) = "0" Then
             If strPCDMISLanguage = "ES" Then RetVal = Cmd2.PutText("ESPESOR_NING", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
             If strPCDMISLanguage = "EN" Then RetVal = Cmd2.PutText("THICKNESS_NONE", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
 
