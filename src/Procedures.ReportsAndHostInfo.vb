@@ -1,5 +1,4 @@
 Imports System
-Imports PcdmisSettings.Settings
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports System.Threading.Thread
