@@ -161,7 +161,6 @@ Partial Module Procedures
     ''' </summary>
     Sub DeterminePCDMISLanguage()
         Dim strLanguageFromFile As String = ""
-        Dim strLanguageFromFile0 As String = ""
         ' If the file is missing or empty, the errors are skipped and the language ends up as
         ' an empty string. In that case the EN and ES branches in CreateScanAsScan_Header do
         ' not run.
