@@ -12,7 +12,7 @@ Partial Module Procedures
     ''' </summary>
     Public Sub CasoPolygon()
         '......................................................................
-        Dim strFeat As String = ""
+        Dim ThicknessNro As String = ""
         '......................................................................
         CMDs2.Add(PCDLRN.OBTYPE.LASER_POLYGON_FEATURE, True)
 
@@ -27,12 +27,12 @@ Partial Module Procedures
         Cmd2.FeatureCommand.AutoPH9 = False
 
         InVal = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
-        strFeat = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
+        ThicknessNro = Cmd1.GetText(PCDLRN.ENUM_FIELD_TYPES.F_THICKNESS, 0)
 
         ' This is a text comparison, so only the exact string "0" takes this branch; "0.0" or
         ' "0.000" goes to the Else branch and is copied as it is. The type keyword is written only
         ' for "ES" and "EN"; with any other language only the zero value is written.
-        If strFeat = "0" Then
+        If ThicknessNro = "0" Then
             If strPCDMISLanguage = "ES" Then RetVal = Cmd2.PutText("ESPESOR_NING", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
             If strPCDMISLanguage = "EN" Then RetVal = Cmd2.PutText("THICKNESS_NONE", PCDLRN.ENUM_FIELD_TYPES.THICKNESS_TYPE, 0)
 
