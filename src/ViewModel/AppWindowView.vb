@@ -86,12 +86,12 @@ Namespace ViewModel
                     Dim lfcurPCDVersion As String = curPCDVers.VersionFullPath
                     ' Example: "C:\Apps\Meas\2019 R2\PCDLRN.exe" gives "C:\Apps\Meas\2019 R2", and
                     ' the last segment "2019 R2" is shown. The file name is removed in any case.
-                    Dim lfcurPCDVersion2 As String = Replace(lfcurPCDVersion, "\PCDLRN.exe", "", Compare:=CompareMethod.Text)
-                    Dim strArrLfcurPCDVersion() As String = lfcurPCDVersion2.Split("\")
-                    Dim lfcurPCDVersion3 As String = strArrLfcurPCDVersion.Last
+                    Dim versionFolder As String = Replace(lfcurPCDVersion, "\PCDLRN.exe", "", Compare:=CompareMethod.Text)
+                    Dim pathSegments() As String = versionFolder.Split("\")
+                    Dim versionName As String = pathSegments.Last
 
                     If PCDVersionBindingList Is Nothing Then PCDVersionBindingList = New BindingList(Of String)
-                    PCDVersionBindingList.Add(lfcurPCDVersion3)
+                    PCDVersionBindingList.Add(versionName)
                 Next
 
                 ' Guarantees an empty list when no version was found, because the
