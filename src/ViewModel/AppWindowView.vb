@@ -145,9 +145,9 @@ Namespace ViewModel
                 Dim list As New List(Of clsPCDVersion)
 
                 Dim ccReg As RegistryKey = My.Computer.Registry.ClassesRoot
-                Dim arrayNames As String() = ccReg.GetSubKeyNames()
+                Dim keyNames As String() = ccReg.GetSubKeyNames()
 
-                For Each itemName As String In arrayNames
+                For Each itemName As String In keyNames
                     ' Only keys like "PCDLRN.Application.14.0" are considered, in any case as the
                     ' registry itself ignores it; lfitemName becomes "14.0".
                     If (Not itemName.StartsWith("PCDLRN.Application.", StringComparison.OrdinalIgnoreCase)) Then
@@ -170,21 +170,21 @@ Namespace ViewModel
 
                     ' Only the machine-wide class registration is searched, so registrations that
                     ' exist only for the current user are skipped.
-                    Dim lregkey2 = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\" & CLSID, False)
-                    If lregkey2 Is Nothing Then
+                    Dim classKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\" & CLSID, False)
+                    If classKey Is Nothing Then
                         Continue For
                     End If
-                    lregkey2.Close()
+                    classKey.Close()
 
-                    Dim lregKey3 = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\" & CLSID & "\LocalServer32", False)
-                    If lregKey3 Is Nothing Then
+                    Dim localServerKey = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\" & CLSID & "\LocalServer32", False)
+                    If localServerKey Is Nothing Then
                         Continue For
                     End If
 
                     ' The default value of LocalServer32 is the server's command line, which is
                     ' often a quoted path.
-                    Dim LocalServer32 As String = lregKey3.GetValue("")
-                    lregKey3.Close()
+                    Dim LocalServer32 As String = localServerKey.GetValue("")
+                    localServerKey.Close()
                     If String.IsNullOrEmpty(LocalServer32) Then
                         Continue For
                     End If
