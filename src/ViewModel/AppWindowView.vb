@@ -83,10 +83,9 @@ Namespace ViewModel
                 'Lese installierte PCDVersionen ein
                 InstalledPCDVersionList = Get_AllInstalledValidPCDVersionsFrom_HKEY_CLASSES_ROOT()
                 For Each curPCDVers As clsPCDVersion In InstalledPCDVersionList
-                    Dim lfcurPCDVersion As String = curPCDVers.VersionFullPath
                     ' Example: "C:\Apps\Meas\2019 R2\PCDLRN.exe" gives "C:\Apps\Meas\2019 R2", and
                     ' the last segment "2019 R2" is shown. The file name is removed in any case.
-                    Dim versionFolder As String = Replace(lfcurPCDVersion, "\PCDLRN.exe", "", Compare:=CompareMethod.Text)
+                    Dim versionFolder As String = Replace(curPCDVers.VersionFullPath, "\PCDLRN.exe", "", Compare:=CompareMethod.Text)
                     Dim pathSegments() As String = versionFolder.Split("\")
                     Dim versionName As String = pathSegments.Last
 
@@ -144,8 +143,7 @@ Namespace ViewModel
                 Dim strPath = "Computer\HKEY_CLASSES_ROOT\"
                 Dim list As New List(Of clsPCDVersion)
 
-                Dim ccReg As RegistryKey = My.Computer.Registry.ClassesRoot
-                Dim keyNames As String() = ccReg.GetSubKeyNames()
+                Dim keyNames As String() = My.Computer.Registry.ClassesRoot.GetSubKeyNames()
 
                 For Each itemName As String In keyNames
                     ' Only keys like "PCDLRN.Application.14.0" are considered, in any case as the
