@@ -140,7 +140,6 @@ Namespace ViewModel
             ' the message.
             Dim functionReturnValue As List(Of clsPCDVersion) = Nothing
             Try
-                Dim strPath = "Computer\HKEY_CLASSES_ROOT\"
                 Dim list As New List(Of clsPCDVersion)
 
                 Dim keyNames As String() = My.Computer.Registry.ClassesRoot.GetSubKeyNames()
