@@ -24,7 +24,7 @@ Partial Friend Class Form1
         '*****************************************************************************************************************
         '*****************************************************************************************************************
 
-        Dim ErrMsg As [Object] = String.Format("{0} " + SplitChar + " {1}", ConstClassName, ConstMethodName)
+        Dim ErrMsg As String = String.Format("{0} " + SplitChar + " {1}", ConstClassName, ConstMethodName)
         Try
             '*****************************************************************************************************************
             '*****************************************************************************************************************
@@ -89,7 +89,7 @@ Partial Friend Class Form1
             'Writing to the CONVERSION LOG FILE
             FileOpen(100, ConversionLogFileName, OpenMode.Output)
             ' The form caption heads the log.
-            PrintLine(100, [Text])
+            PrintLine(100, Text)
             PrintLine(100, "#")
             PrintLine(100, "Source Partprogram: " + SourcePPName)
             If GlobalConversionType = 1 Then
@@ -1172,7 +1172,7 @@ Partial Friend Class Form1
             PCD_EW2.Visible = True
             PCD_CW2.Visible = True
             'open the conversion log file
-            Dim objShell As [Object]
+            Dim objShell As Object
             ' The log opens in the program registered for its file type; the last argument shows
             ' its window normally.
             objShell = CreateObject("shell.application")
@@ -1185,7 +1185,7 @@ Partial Friend Class Form1
         Catch ex As Exception
             ' The caption is "class - method", built from ErrMsg. Execution then reaches End, so
             ' any failure also closes the application.
-            MessageBox.Show(ex.Message, CStr(ErrMsg), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(ex.Message, ErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 #End Region
         End

@@ -116,7 +116,6 @@ Partial Friend Class Form1
 	Private Sub Form1_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Try
 
-
 			ComboBox1.Enabled = False
 			ComboBox2.Enabled = False
 
@@ -748,7 +747,7 @@ Partial Friend Class Form1
                 ' Me.Controls holds only top-level controls. Controls inside a container are
                 ' disabled through their container.
                 For Each item As Control In Me.Controls
-                    Dim controlType As Type = item.[GetType]()
+                    Dim controlType As Type = item.GetType()
                     If String.Equals(controlType.Name, NameOf(MenuStrip)) AndAlso Diagnostics.Debugger.IsAttached Then
                         Diagnostics.Debugger.Break()
                     End If

@@ -231,7 +231,7 @@ DoAnotherScan:  '(13/01/2024)
 
         ElseIf Cmd1.Type = OBTYPE.MOVE_ROTAB Then                    'Mira si el objeto también tiene movimientos rotab.
             If ConvertMachineMotion = True Then
-                CasoRotABInsdideAScan(InsertionPointAfterMove)
+                CasoRotABInsideAScan(InsertionPointAfterMove)
                 Repeated = True
             End If
 

@@ -661,7 +661,7 @@ Partial Module Procedures
     ''' <summary>
     ''' Copies a rotary table move met inside a scan like CasoMachineMovesInsideAScan.
     ''' </summary>
-    Public Sub CasoRotABInsdideAScan(ByRef InsertionPointAfterMove As Command)
+    Public Sub CasoRotABInsideAScan(ByRef InsertionPointAfterMove As Command)
         CopyThroughClipboard()
         InsertionPointAfterMove = CMDs2.CurrentCommand
     End Sub

@@ -206,7 +206,6 @@ Partial Module Procedures
   ''' </summary>
   Public Sub DefineKeys()
 
-
     ' Wow6432Node is the 32-bit registry view on 64-bit Windows. Both the 32-bit and 64-bit plugin
     ' keys are looked up under it here.
     KeyToRead(1) =
