@@ -41,7 +41,6 @@ Partial Friend Class Form1
 
             Dim FieldIndex As Long = 0
             Dim FieldText As String = ""
-            Dim Bool2 As Boolean = False
             Dim SourceTipID As String = ""
             Dim TimeText As String = ""
             Dim PercentDone As Integer
@@ -270,7 +269,6 @@ Partial Friend Class Form1
                 If String.Equals(Cmd1.ID, "A3") AndAlso Debugger.IsAttached Then
                     Debugger.Break()
                 End If
-                Bool2 = False
                 ' A single-arm command switches the destination's current arm to match the source:
                 ' slave arm means arm 2, otherwise arm 1. Commands for both arms leave the current
                 ' arm unchanged.

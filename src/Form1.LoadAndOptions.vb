@@ -71,13 +71,10 @@ Partial Friend Class Form1
     Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
         Dim SegmentTime As Double = 0
         Dim TotalTime As Double = 0
-        Dim LastTime As Double = 0
 
         'Read  Last Time Estimated
 
         LastEstimatedTime = EstimatedTime
-
-        LastTime = LastEstimatedTime.ToOADate
 
         ' Get time
         CurrentTime = Now
